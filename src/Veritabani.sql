@@ -1,0 +1,6 @@
+CREATE TABLE [dbo].[Sirketler] ([SirketKod] [nvarchar] (10) COLLATE Turkish_CI_AS NOT NULL ,[SirketAdi] [nvarchar] (50) COLLATE Turkish_CI_AS NULL ,[SirketUzunAdi] [nvarchar] (100) COLLATE Turkish_CI_AS NULL ,[Sifre] [nvarchar] (20) COLLATE Turkish_CI_AS NULL ,[Durumu] [nvarchar] (10) COLLATE Turkish_CI_AS NULL ,[Donemi] [nvarchar] (10) COLLATE Turkish_CI_AS NULL ) ON [PRIMARY]
+CREATE TABLE [dbo].[TANIMLAR] ([IslemTuru] [nvarchar] (20) COLLATE Turkish_CI_AS NOT NULL ,[FormTuru] [nvarchar] (20) COLLATE Turkish_CI_AS NOT NULL ,[TanimTuru] [nvarchar] (20) COLLATE Turkish_CI_AS NOT NULL ,[SirketKod] [nvarchar] (10) COLLATE Turkish_CI_AS NOT NULL ,[Tanim] [nvarchar] (50) COLLATE Turkish_CI_AS NULL ) ON [PRIMARY]
+CREATE TABLE [dbo].[Kullanicilar] ([KullaniciKodu] [nvarchar] (10) COLLATE Turkish_CI_AS NOT NULL ) ON [PRIMARY]
+CREATE TABLE [dbo].[ProjeAltGorev] ([Kullanan] [nvarchar] (20) COLLATE Turkish_CI_AS NOT NULL ,[Kullanan2] [nvarchar] (20) COLLATE Turkish_CI_AS NOT NULL ) ON [PRIMARY]
+CREATE TABLE [dbo].[GuvenlikAyarlari] ([Kullanici] [nvarchar] (20) COLLATE Turkish_CI_AS NOT NULL ) ON [PRIMARY]
+CREATE TABLE [dbo].[KodSahaBasliklari] ([Kullanan] [nvarchar] (20) COLLATE Turkish_CI_AS NOT NULL ,[KartTipi] [nvarchar] (15) COLLATE Turkish_CI_AS NOT NULL ) ON [PRIMARY]

@@ -1,0 +1,98 @@
+' SQL Server stand-in (not SQL Server): turns the T-SQL that the program sends into PostgreSQL statements.
+' String literals are set aside first, so that no rule changes what they hold.
+Imports System.Text.RegularExpressions
+
+Public Module Translator
+    Private Const Opts As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
+    Private Const Literal As String = "\x01\d+\x01"
+
+    Private ReadOnly Types As New Dictionary(Of String, String) From {
+        {"nvarchar", "varchar"}, {"nchar", "char"}, {"varchar", "varchar"}, {"char", "char"}, {"money", "numeric(19,4)"},
+        {"datetime", "timestamp"}, {"numeric", "numeric"}, {"int", "int"}, {"smallint", "smallint"}, {"text", "text"}}
+
+    ''' <summary>
+    ''' The PostgreSQL statements of one batch. Names gets each name of the batch in lower case, with the
+    ''' spelling the batch gave it, so that result columns can be named as the statement named them.
+    ''' </summary>
+    Public Function Translate(sql As String, names As Dictionary(Of String, String)) As List(Of String)
+        Dim literals As New List(Of String)
+        Dim text = Regex.Replace(sql, "(?<!\w)N'(?:[^']|'')*'|'(?:[^']|'')*'",
+            Function(m)
+                literals.Add(If(m.Value.StartsWith("'"), m.Value, m.Value.Substring(1)))
+                Return ChrW(1) & (literals.Count - 1) & ChrW(1)
+            End Function)
+        For Each m As Match In Regex.Matches(text, "\[((?:[^\]]|\]\])*)\]|[A-Za-z_]\w*")
+            Dim name = If(m.Groups(1).Success, m.Groups(1).Value.Replace("]]", "]"), m.Value)
+            names.TryAdd(name.ToLowerInvariant(), name)
+        Next
+
+        text = Regex.Replace(text, "\bif\s+exists\s*\(\s*select\s+\*\s+from\s+dbo\.sysobjects\s+where\s+id\s*=\s*object_id\s*\(\s*" & Literal &
+                             "\s*\)\s+and\s+objectproperty\s*\(\s*id\s*,\s*" & Literal & "\s*\)\s*=\s*1\s*\)\s*drop\s+table\s", "drop table if exists ", Opts)
+        Dim result As New List(Of String)
+        For Each statement In Split(text)
+            For Each translated In TranslateStatement(statement, literals)
+                result.Add(Regex.Replace(translated, "\x01(\d+)\x01", Function(m) literals(CInt(m.Groups(1).Value))))
+            Next
+        Next
+        Return result
+    End Function
+
+    ''' <summary>Cuts a batch at semicolons, and before each CREATE, DROP, ALTER or EXEC outside parentheses.</summary>
+    Private Function Split(text As String) As List(Of String)
+        Dim parts As New List(Of String)
+        Dim depth = 0, start = 0
+        For i = 0 To text.Length - 1
+            Dim c = text(i)
+            If c = "("c Then depth += 1
+            If c = ")"c Then depth -= 1
+            Dim cut = depth = 0 AndAlso (c = ";"c OrElse (i > start AndAlso Char.IsWhiteSpace(text(i - 1)) AndAlso
+                      Regex.IsMatch(text.Substring(i, Math.Min(8, text.Length - i)), "^(create|drop|alter|exec)\b", RegexOptions.IgnoreCase)))
+            If cut Then
+                parts.Add(text.Substring(start, i - start))
+                start = If(c = ";"c, i + 1, i)
+            End If
+        Next
+        parts.Add(text.Substring(start))
+        Return parts.FindAll(Function(p) p.Trim() <> "")
+    End Function
+
+    Private Function TranslateStatement(s As String, literals As List(Of String)) As String()
+        Dim exec = Regex.Match(s, "^\s*exec(?:ute)?\s+(\w+)(.*)$", Opts)
+        If exec.Success Then
+            Dim args As New List(Of String)
+            For Each m As Match In Regex.Matches(exec.Groups(2).Value, Literal)
+                Dim quoted = literals(CInt(m.Value.Trim(ChrW(1))))
+                args.Add(quoted.Substring(1, quoted.Length - 2).Replace("''", "'"))
+            Next
+            Select Case exec.Groups(1).Value.ToLowerInvariant()
+                Case "sp_addlogin" : Return {$"create role {Id(args(0))} login password {Quote(args(1))}"}
+                Case "sp_addsrvrolemember" : Return {$"alter role {Id(args(0))} superuser"}
+                Case "sp_grantdbaccess" : Return {$"create schema {Id(args.Last())} authorization {Id(args(0))}", $"comment on schema {Id(args.Last())} is {Quote(args.Last())}"}
+                Case "sp_revokedbaccess" : Return {$"drop schema {Id(args(0))}"}
+                Case "sp_droplogin" : Return {$"drop role {Id(args(0))}"}
+            End Select
+        End If
+        s = Regex.Replace(s, "\bCOLLATE\s+\w+", "", Opts)
+        s = Regex.Replace(s, "\b(TEXTIMAGE_)?ON\s+\[PRIMARY\]", "", Opts)
+        s = Regex.Replace(s, "\b(NON)?CLUSTERED\b", "", Opts)
+        s = Regex.Replace(s, "\bWITH\s*\(\s*NOLOCK\s*\)", "", Opts)
+        s = Regex.Replace(s, "\bISNULL\s*\(", "coalesce(", Opts)
+        s = Regex.Replace(s, "\bCONVERT\s*\(\s*DATETIME\s*,\s*([^,()]+?)\s*,\s*103\s*\)", "to_timestamp($1, 'DD.MM.YYYY')::timestamp", Opts)
+        s = Regex.Replace(s, "\[?numeric\]?\s*\(\s*\d+\s*,\s*0\s*\)\s*IDENTITY\s*\(\s*\d+\s*,\s*\d+\s*\)", "bigint generated by default as identity", Opts)
+        s = Regex.Replace(s, "(?<=[\w\]]\s*)\[(nvarchar|nchar|varchar|char|money|datetime|numeric|int|smallint|text)\]", Function(m) Types(m.Groups(1).Value.ToLowerInvariant()), Opts)
+        s = Regex.Replace(s, "\b(dbo\.)?sysdatabases\b", "(select datname as name from pg_database where not datistemplate) sysdatabases", Opts)
+        s = Regex.Replace(s, "\b(dbo\.)?sysusers\b", "(select coalesce(obj_description(oid, 'pg_namespace'), nspname) as name from pg_namespace " &
+                          "where nspname not like 'pg\_%' and nspname not in ('information_schema', 'public')) sysusers", Opts)
+        s = Regex.Replace(s, "\[((?:[^\]]|\]\])*)\]", Function(m) Id(m.Groups(1).Value.Replace("]]", "]")))
+        Return {s}
+    End Function
+
+    ''' <summary>A name as PostgreSQL keeps it: lower case, since SQL Server's names are case-insensitive.</summary>
+    Public Function Id(name As String) As String
+        Return """" & name.ToLowerInvariant().Replace("""", """""") & """"
+    End Function
+
+    Public Function Quote(value As String) As String
+        Return "'" & value.Replace("'", "''") & "'"
+    End Function
+End Module
