@@ -19,6 +19,10 @@ Module Program
                     For Each form In Application.OpenForms.Cast(Of Form)().ToList()
                         form.Close()
                     Next
+                    ' Each test starts with new default instances.
+                    For Each instance In GetType(WindowsApplication1.My.MyProject.MyForms).GetProperties().Where(Function(p) GetType(Form).IsAssignableFrom(p.PropertyType))
+                        instance.SetValue(Formlar, Nothing)
+                    Next
                 End Try
             Next
         Next
