@@ -139,7 +139,7 @@ Public Class MHIDEVIR
             komutx.Parameters.AddWithValue("@Aciklama", "Devir İşlemi")
             ' The picker text is parsed with the current culture.
             komutx.Parameters.AddWithValue("@Tarih", CDate(MaskEdBox1.Text))
-            komutx.Parameters.AddWithValue("@VadeTarihi", CDate(MaskEdBox1.Text))
+            komutx.Parameters.AddWithValue("@VadeTarihi", CDate(MaskEdBox1.Text).ToString("dd.MM.yyyy"))
             If RadioButton1.Checked = True Then
                 komutx.Parameters.AddWithValue("@FisTipi", "Açılış")
             Else

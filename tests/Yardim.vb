@@ -37,4 +37,29 @@ Module Yardim
         Dim Grid = Formlar.SIRKETACILIS.dataGridView1
         Grid.CurrentCell = Grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = kod).Cells(0)
     End Sub
+
+    ''' <summary>Chooses the "code - name" entry of a company in a window's list.</summary>
+    Sub SirketSec(liste As ComboBox, kod As String)
+        liste.SelectedItem = liste.Items.Cast(Of Object)().First(Function(o) CStr(o).StartsWith(kod & " - "))
+    End Sub
+
+    ''' <summary>A ledger line, as the rest of the accounting system writes it.</summary>
+    Sub Fis(kod As String, hesap As String, tarih As String, fisNo As Integer, aciklama As String, islemTuru As String, fisTipi As String, tutar As Integer)
+        Dim Borc = If(islemTuru = "Borç", tutar, 0)
+        Calistir($"insert into [{kod}].[MuhasebeIslemleri] ([HesapKodu], [HesapAdi], [Tarih], [FisNo], [MaddeNo], [Aciklama], [IslemTuru], [FisTipi], [Tutar], [BorcTutar], [AlacakTutar]) " &
+                 $"values ('{hesap}', 'Hesap {hesap}', '{tarih}', {fisNo}, 1, '{aciklama}', '{islemTuru}', '{fisTipi}', {tutar}, {Borc}, {tutar - Borc})")
+    End Sub
+
+    ''' <summary>The given columns of each ledger line of a company, by account, description and row.</summary>
+    Function Fisler(kod As String, Optional sutunlar As String = "HesapKodu, Aciklama, IslemTuru, Tutar") As List(Of String)
+        Dim Satirlar As New List(Of String)
+        Using Baglanti As New SqlClient.SqlConnection(CONNECTION), Komut As New SqlClient.SqlCommand($"select {sutunlar} from [{kod}].[MuhasebeIslemleri] order by HesapKodu, Aciklama, Row_ID", Baglanti)
+            Baglanti.Open()
+            Dim Okuyucu = Komut.ExecuteReader()
+            While Okuyucu.Read()
+                Satirlar.Add(String.Join(" ", Enumerable.Range(0, Okuyucu.FieldCount).Select(Function(i) If(TypeOf Okuyucu(i) Is Decimal, CDec(Okuyucu(i)).ToString("0.##"), Okuyucu(i).ToString()))))
+            End While
+        End Using
+        Return Satirlar
+    End Function
 End Module
