@@ -7,4 +7,4 @@ dotnet build tests/Tests.vbproj -v q -nologo
 rm -rf db-test
 trap 'stubs/standin.sh stop db-test' EXIT
 stubs/standin.sh start db-test
-LANG=tr_TR.UTF-8 MONO_IOMAP=all xvfb-run -a mono tests/bin/Debug/net48/Tests.exe
+LANG=tr_TR.UTF-8 xvfb-run -a mono tests/bin/Debug/net48/Tests.exe
