@@ -25,6 +25,8 @@ fi
 dotnet build "$here/SqlServerStandIn.vbproj" -v q -nologo >/dev/null
 standin="dotnet $here/bin/Debug/net10.0/SqlServerStandIn.dll"
 chown postgres "$dir"
+d=$dir
+while [ "$d" != / ]; do d=$(dirname "$d"); as_postgres test -x "$d" || chmod o+x "$d"; done
 fresh=
 if [ ! -f "$dir/data/PG_VERSION" ]; then
   as_postgres "$bin/initdb" -D "$dir/data" -U postgres -E UTF8 --locale=C.UTF-8 --auth-local=trust --auth-host=scram-sha-256 >/dev/null
