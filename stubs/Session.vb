@@ -17,6 +17,7 @@ Public Class Session
 
     Public Sub New(client As TcpClient)
         Me.Client = client
+        client.NoDelay = True
         Stream = client.GetStream()
     End Sub
 
