@@ -1,15 +1,7 @@
 Public Class NumaraTests
     ''' <summary>A column of a company table, in row order.</summary>
     Private Function Sutun(kod As String, tablo As String, ad As String, Optional kosul As String = "1 = 1") As String
-        Dim Degerler As New List(Of String)
-        Using Baglanti As New SqlClient.SqlConnection(CONNECTION), Komut As New SqlClient.SqlCommand($"select {ad} from [{kod}].[{tablo}] where {kosul} order by Row_ID", Baglanti)
-            Baglanti.Open()
-            Dim Okuyucu = Komut.ExecuteReader()
-            While Okuyucu.Read()
-                Degerler.Add(CDec(Okuyucu(0)).ToString("0"))
-            End While
-        End Using
-        Return String.Join(" ", Degerler)
+        Return String.Join(" ", Satirlar($"select {ad} from [{kod}].[{tablo}] where {kosul} order by Row_ID"))
     End Function
 
     Public Sub CekSenetNumaralariHerEvrakTipindeBirdenDizilir()

@@ -52,14 +52,19 @@ Module Yardim
 
     ''' <summary>The given columns of each ledger line of a company, by account, description and row.</summary>
     Function Fisler(kod As String, Optional sutunlar As String = "HesapKodu, Aciklama, IslemTuru, Tutar") As List(Of String)
-        Dim Satirlar As New List(Of String)
-        Using Baglanti As New SqlClient.SqlConnection(CONNECTION), Komut As New SqlClient.SqlCommand($"select {sutunlar} from [{kod}].[MuhasebeIslemleri] order by HesapKodu, Aciklama, Row_ID", Baglanti)
+        Return Satirlar($"select {sutunlar} from [{kod}].[MuhasebeIslemleri] order by HesapKodu, Aciklama, Row_ID")
+    End Function
+
+    ''' <summary>Each row of a query as its values joined by spaces; decimals without trailing zeros.</summary>
+    Function Satirlar(sql As String) As List(Of String)
+        Dim Sonuc As New List(Of String)
+        Using Baglanti As New SqlClient.SqlConnection(CONNECTION), Komut As New SqlClient.SqlCommand(sql, Baglanti)
             Baglanti.Open()
             Dim Okuyucu = Komut.ExecuteReader()
             While Okuyucu.Read()
-                Satirlar.Add(String.Join(" ", Enumerable.Range(0, Okuyucu.FieldCount).Select(Function(i) If(TypeOf Okuyucu(i) Is Decimal, CDec(Okuyucu(i)).ToString("0.##"), Okuyucu(i).ToString()))))
+                Sonuc.Add(String.Join(" ", Enumerable.Range(0, Okuyucu.FieldCount).Select(Function(i) If(TypeOf Okuyucu(i) Is Decimal, CDec(Okuyucu(i)).ToString("0.##"), Okuyucu(i).ToString()))))
             End While
         End Using
-        Return Satirlar
+        Return Sonuc
     End Function
 End Module
