@@ -177,7 +177,7 @@ Public Class Session
             r.ReadByte()
             values.Add(New KeyValuePair(Of String, Object)(name, ReadValue(r)))
         End While
-        Dim parameters = values.Skip(2).ToDictionary(Function(p) p.Key.ToLowerInvariant(), Function(p) p.Value)
+        Dim parameters = values.Skip(2).ToDictionary(Function(p) p.Key, Function(p) p.Value, StringComparer.OrdinalIgnoreCase)
         Execute(CStr(values(0).Value), parameters)
     End Sub
 
@@ -214,7 +214,7 @@ Public Class Session
     Private Sub Execute(sql As String, parameters As Dictionary(Of String, Object))
         If parameters IsNot Nothing Then
             sql = Text.RegularExpressions.Regex.Replace(sql, "'(?:[^']|'')*'|@\w+",
-                Function(m) If(m.Value.StartsWith("@") AndAlso parameters.ContainsKey(m.Value.ToLowerInvariant()), LiteralOf(parameters(m.Value.ToLowerInvariant())), m.Value))
+                Function(m) If(m.Value.StartsWith("@") AndAlso parameters.ContainsKey(m.Value), LiteralOf(parameters(m.Value)), m.Value))
         End If
         Dim reply As New MemoryStream
         Dim names As New Dictionary(Of String, String)
