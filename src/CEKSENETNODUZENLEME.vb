@@ -45,59 +45,63 @@ Public Class CEKSENETNODUZENLEME
             ' pass can group them. For example, old numbers 5, 5, 9, 12 become 1, 1, 2, 3.
             sgl = "select * from [" & kaynakverisirketadi & "].[" & table & "] ORDER BY EvrakNo"
 
-            Dim conn As New SqlConnection(CONNECTION)
-            If conn.State = ConnectionState.Closed Then conn.Open()
-            ' This second connection runs the updates because the first one stays busy with the
-            ' open reader until the loop ends.
-            Dim conn2 As New SqlConnection(CONNECTION)
-            If conn2.State = ConnectionState.Closed Then conn2.Open()
-            Dim cmd As New SqlCommand(sgl, conn)
-            Dim dr As SqlDataReader
-            dr = cmd.ExecuteReader
-            Dim yenievrakno As Double = 1
-            Dim sayac As Double = 0
-            Dim EvrakNo As Double
-            While dr.Read
-                ' The first row only records its old number as the baseline and always gets 1.
-                If sayac = 0 Then
-                    ' The trimmed text converts implicitly to Double, so a non-numeric EvrakNo
-                    ' raises an exception here.
-                    EvrakNo = Trim(dr("EvrakNo").ToString)
-                    Dim del = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2)
-                    del.Parameters.AddWithValue("@EvrakNo", yenievrakno)
-                    del.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
-                    Dim effects As Integer
-                    effects = del.ExecuteNonQuery()
-                    del.Parameters.Clear()
-                    del.Dispose()
+            Using conn As New SqlConnection(CONNECTION)
+                If conn.State = ConnectionState.Closed Then conn.Open()
+                ' This second connection runs the updates because the first one stays busy with the
+                ' open reader until the loop ends.
+                Using conn2 As New SqlConnection(CONNECTION)
+                    If conn2.State = ConnectionState.Closed Then conn2.Open()
+                    Dim Islem As SqlTransaction = conn2.BeginTransaction()
+                    Dim cmd As New SqlCommand(sgl, conn)
+                    Dim dr As SqlDataReader
+                    dr = cmd.ExecuteReader
+                    Dim yenievrakno As Double = 1
+                    Dim sayac As Double = 0
+                    Dim EvrakNo As Double
+                    While dr.Read
+                        ' The first row only records its old number as the baseline and always gets 1.
+                        If sayac = 0 Then
+                            ' The trimmed text converts implicitly to Double, so a non-numeric EvrakNo
+                            ' raises an exception here.
+                            EvrakNo = Trim(dr("EvrakNo").ToString)
+                            Dim del = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2, Islem)
+                            del.Parameters.AddWithValue("@EvrakNo", yenievrakno)
+                            del.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
+                            Dim effects As Integer
+                            effects = del.ExecuteNonQuery()
+                            del.Parameters.Clear()
+                            del.Dispose()
 
-                Else
-                    ' A new number starts only when the old value differs from the previous row's,
-                    ' so duplicates keep the same new number.
-                    If EvrakNo <> Trim(dr("EvrakNo").ToString) Then
-                        yenievrakno = yenievrakno + 1
-                    End If
+                        Else
+                            ' A new number starts only when the old value differs from the previous row's,
+                            ' so duplicates keep the same new number.
+                            If EvrakNo <> Trim(dr("EvrakNo").ToString) Then
+                                yenievrakno = yenievrakno + 1
+                            End If
 
-                    EvrakNo = Trim(dr("EvrakNo").ToString)
+                            EvrakNo = Trim(dr("EvrakNo").ToString)
 
-                    Dim del1 = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2)
-                    del1.Parameters.AddWithValue("@EvrakNo", yenievrakno)
-                    del1.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
-                    Dim effects As Integer
-                    effects = del1.ExecuteNonQuery()
-                    del1.Parameters.Clear()
-                    del1.Dispose()
+                            Dim del1 = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2, Islem)
+                            del1.Parameters.AddWithValue("@EvrakNo", yenievrakno)
+                            del1.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
+                            Dim effects As Integer
+                            effects = del1.ExecuteNonQuery()
+                            del1.Parameters.Clear()
+                            del1.Dispose()
 
-                End If
-                sayac = sayac + 1
-            End While
+                        End If
+                        sayac = sayac + 1
+                    End While
 
-            cmd.Dispose()
-            dr.Close()
-            conn.Close()
-            conn.Dispose()
-            conn2.Close()
-            conn2.Dispose()
+                    Islem.Commit()
+                    cmd.Dispose()
+                    dr.Close()
+                    conn.Close()
+                    conn.Dispose()
+                    conn2.Close()
+                    conn2.Dispose()
+                End Using
+            End Using
 
             MsgBox("İşlem Tamamlanmıştır", MsgBoxStyle.Information)
         End If

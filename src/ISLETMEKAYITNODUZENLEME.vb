@@ -41,58 +41,64 @@ Public Class ISLETMEKAYITNODUZENLEME
         Dim Sorgu As String = ""
         ' This sort order decides the new sequence. Row_ID breaks ties so repeated runs give the
         ' same result.
-        Sorgu = ("select * from [" & Sirket & "].[MuhasebeIsletme] where IslemTipi=@IslemTipi ORDER BY Tarih, EvrakNo, Row_ID")
+        Sorgu = ("select * from [" & Sirket & "].[MuhasebeIsletme] where IslemTipi=@IslemTipi and Tarih>=@Tarih1 and Tarih<=@Tarih2 ORDER BY Tarih, EvrakNo, Row_ID")
 
-        Dim Baglanti1 As New SqlConnection(CONNECTION)
-        If Baglanti1.State = ConnectionState.Closed Then Baglanti1.Open()
+        Using Baglanti1 As New SqlConnection(CONNECTION)
+            If Baglanti1.State = ConnectionState.Closed Then Baglanti1.Open()
 
-        ' A second connection is needed because Reader1 keeps Baglanti1 busy until it is closed,
-        ' and SqlClient refuses another command on a connection with an open reader.
-        Dim Command As New SqlConnection(CONNECTION)
-        If Command.State = ConnectionState.Closed Then Command.Open()
-        Dim Database1 As New SqlCommand(Sorgu, Baglanti1)
-        Database1.Parameters.AddWithValue("@IslemTipi", OzelCombobox1.Text)
-        Dim Reader1 As SqlDataReader = Database1.ExecuteReader
+            ' A second connection is needed because Reader1 keeps Baglanti1 busy until it is closed,
+            ' and SqlClient refuses another command on a connection with an open reader.
+            Using Command As New SqlConnection(CONNECTION)
+                If Command.State = ConnectionState.Closed Then Command.Open()
+                Dim Islem As SqlTransaction = Command.BeginTransaction()
+                Dim Database1 As New SqlCommand(Sorgu, Baglanti1)
+                Database1.Parameters.AddWithValue("@IslemTipi", OzelCombobox1.Text)
+                Database1.Parameters.AddWithValue("@Tarih1", Tarih1)
+                Database1.Parameters.AddWithValue("@Tarih2", Tarih2)
+                Dim Reader1 As SqlDataReader = Database1.ExecuteReader
 
-        Dim sayac_evrakno As Double = Text5.Text
+                Dim sayac_evrakno As Double = Text5.Text
 
-        Dim evraknoilk As Double
-        Dim evrakno As String = ""
-        Dim sayac As Double = 0
-        While Reader1.Read
-            If sayac = 0 Then
-                evraknoilk = Trim(Reader1("EvrakNo").ToString())
-                Dim Guncelle As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Command)
-                Guncelle.Parameters.AddWithValue("@EvrakNo", sayac_evrakno)
-                Guncelle.Parameters.AddWithValue("@Row_ID", Trim(Reader1("Row_ID").ToString()))
-                Dim GuncellemeSonuc As Integer = Guncelle.ExecuteNonQuery()
-                Guncelle.Parameters.Clear()
-                Guncelle.Dispose()
-            Else
-                ' The number advances only when the original EvrakNo differs from the previous
-                ' row's. For example, start 100 with old numbers 7, 7, 9 gives 100, 100, 101.
-                If evraknoilk <> Trim(Reader1("EvrakNo").ToString()) Then
-                    sayac_evrakno += 1
-                End If
-                ' Holds the pre-update value read from the reader, so later comparisons use the
-                ' old numbering, not the new one.
-                evraknoilk = Trim(Reader1("EvrakNo").ToString())
+                Dim evraknoilk As Double
+                Dim evrakno As String = ""
+                Dim sayac As Double = 0
+                While Reader1.Read
+                    If sayac = 0 Then
+                        evraknoilk = Trim(Reader1("EvrakNo").ToString())
+                        Dim Guncelle As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Command, Islem)
+                        Guncelle.Parameters.AddWithValue("@EvrakNo", sayac_evrakno)
+                        Guncelle.Parameters.AddWithValue("@Row_ID", Trim(Reader1("Row_ID").ToString()))
+                        Dim GuncellemeSonuc As Integer = Guncelle.ExecuteNonQuery()
+                        Guncelle.Parameters.Clear()
+                        Guncelle.Dispose()
+                    Else
+                        ' The number advances only when the original EvrakNo differs from the previous
+                        ' row's. For example, start 100 with old numbers 7, 7, 9 gives 100, 100, 101.
+                        If evraknoilk <> Trim(Reader1("EvrakNo").ToString()) Then
+                            sayac_evrakno += 1
+                        End If
+                        ' Holds the pre-update value read from the reader, so later comparisons use the
+                        ' old numbering, not the new one.
+                        evraknoilk = Trim(Reader1("EvrakNo").ToString())
 
-                Dim Guncelle2 As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Command)
-                Guncelle2.Parameters.AddWithValue("@EvrakNo", sayac_evrakno)
-                Guncelle2.Parameters.AddWithValue("@Row_ID", Trim(Reader1("Row_ID").ToString()))
-                Dim GuncellemeSonuc2 As Integer = Guncelle2.ExecuteNonQuery()
-                Guncelle2.Parameters.Clear()
-                Guncelle2.Dispose()
-            End If
-            sayac += 1
-        End While
-        Database1.Dispose()
-        Reader1.Close()
-        Baglanti1.Close()
-        Baglanti1.Dispose()
-        Command.Close()
-        Command.Dispose()
+                        Dim Guncelle2 As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Command, Islem)
+                        Guncelle2.Parameters.AddWithValue("@EvrakNo", sayac_evrakno)
+                        Guncelle2.Parameters.AddWithValue("@Row_ID", Trim(Reader1("Row_ID").ToString()))
+                        Dim GuncellemeSonuc2 As Integer = Guncelle2.ExecuteNonQuery()
+                        Guncelle2.Parameters.Clear()
+                        Guncelle2.Dispose()
+                    End If
+                    sayac += 1
+                End While
+                Islem.Commit()
+                Database1.Dispose()
+                Reader1.Close()
+                Baglanti1.Close()
+                Baglanti1.Dispose()
+                Command.Close()
+                Command.Dispose()
+            End Using
+        End Using
         MsgBox("İşlem Tamamlanmıştır", MsgBoxStyle.Information)
     End Sub
 

@@ -24,10 +24,6 @@ Public Class MUHFISNODUZENLEME
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Any failing statement is skipped and execution continues, so the completion message
-        ' still appears.
-        On Error Resume Next
-
         If Combo3.Text = "" Then
             MsgBox("Lütfen Yöntem Seçiniz!", MsgBoxStyle.Critical, "Yöntem Kontrolü")
             Exit Sub
@@ -66,73 +62,77 @@ Public Class MUHFISNODUZENLEME
             ' when FisTipi or FisNo differs from the previous row. For example, FisNo 7, 7, 9 with
             ' start 1 become 1, 1, 2.
             SORGU = "select * from [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] where Tarih>=" & TARIHFORMATI(TARIH1) & " and Tarih<=" & TARIHFORMATI(TARIH2) & " " & FISTIPI & " ORDER BY Tarih, Kod3,FisNo, Row_ID"
-            Dim KONT As SqlConnection = New SqlConnection(CONNECTION)
-            If KONT.State = ConnectionState.Closed Then
-                KONT.Open()
-            End If
-            Dim KONT2 As SqlConnection = New SqlConnection(CONNECTION)
-            If KONT2.State = ConnectionState.Closed Then
-                KONT2.Open()
-            End If
-            Dim cmd As SqlCommand = New SqlCommand(SORGU, KONT)
-            ' Add @FisTipi only when the clause that names it was appended.
-            If FISTIPI <> "" Then cmd.Parameters.AddWithValue("@FisTipi", Combo2.Text)
-            cmd.CommandTimeout = 100000000
-            Dim dataReader As SqlDataReader = cmd.ExecuteReader()
-
-            Dim sayac As Double = CDbl(Text5.Text)
-
-            Dim ARATUT As String = ""
-            Dim sayi1 As Double = 0
-
-            While dataReader.Read = True
-
-                If sayi1 = 0 Then
-                    YeniFisNo = Trim(dataReader("FisNo").ToString)
-                    ARATUT = Trim(dataReader("FisTipi").ToString)
-                    Dim sayi2 As Integer
-                    ' Updates use KONT2 because KONT stays busy with the open reader until the
-                    ' loop ends.
-                    Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2)
-                    cmd12.CommandTimeout = 100000000
-                    cmd12.Parameters.AddWithValue("@FisNo", sayac)
-                    cmd12.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
-                    sayi2 = cmd12.ExecuteNonQuery()
-                    cmd12.Parameters.Clear()
-                    cmd12.Dispose()
-
-                Else
-
-
-                    If ARATUT <> Trim(dataReader("FisTipi").ToString) Then
-                        sayac += 1
-                    Else
-                        If YeniFisNo <> Trim(dataReader("FisNo").ToString) Then
-                            sayac += 1
-                        End If
-                    End If
-
-                    ARATUT = Trim(dataReader("FisTipi").ToString)
-                    YeniFisNo = Trim(dataReader("FisNo").ToString)
-                    Dim sayi2 As Integer
-                    Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2)
-                    cmd12.Parameters.AddWithValue("@FisNo", sayac)
-                    cmd12.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
-                    sayi2 = cmd12.ExecuteNonQuery()
-                    cmd12.Parameters.Clear()
-                    cmd12.Dispose()
+            Using KONT As SqlConnection = New SqlConnection(CONNECTION)
+                If KONT.State = ConnectionState.Closed Then
+                    KONT.Open()
                 End If
+                Using KONT2 As SqlConnection = New SqlConnection(CONNECTION)
+                    If KONT2.State = ConnectionState.Closed Then
+                        KONT2.Open()
+                    End If
+                    Dim Islem As SqlTransaction = KONT2.BeginTransaction()
+                    Dim cmd As SqlCommand = New SqlCommand(SORGU, KONT)
+                    ' Add @FisTipi only when the clause that names it was appended.
+                    If FISTIPI <> "" Then cmd.Parameters.AddWithValue("@FisTipi", Combo2.Text)
+                    cmd.CommandTimeout = 100000000
+                    Dim dataReader As SqlDataReader = cmd.ExecuteReader()
+
+                    Dim sayac As Double = CDbl(Text5.Text)
+
+                    Dim ARATUT As String = ""
+                    Dim sayi1 As Double = 0
+
+                    While dataReader.Read = True
+
+                        If sayi1 = 0 Then
+                            YeniFisNo = Trim(dataReader("FisNo").ToString)
+                            ARATUT = Trim(dataReader("FisTipi").ToString)
+                            Dim sayi2 As Integer
+                            ' Updates use KONT2 because KONT stays busy with the open reader until the
+                            ' loop ends.
+                            Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
+                            cmd12.CommandTimeout = 100000000
+                            cmd12.Parameters.AddWithValue("@FisNo", sayac)
+                            cmd12.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
+                            sayi2 = cmd12.ExecuteNonQuery()
+                            cmd12.Parameters.Clear()
+                            cmd12.Dispose()
+
+                        Else
 
 
-                sayi1 += 1
-            End While
+                            If ARATUT <> Trim(dataReader("FisTipi").ToString) Then
+                                sayac += 1
+                            Else
+                                If YeniFisNo <> Trim(dataReader("FisNo").ToString) Then
+                                    sayac += 1
+                                End If
+                            End If
 
-            cmd.Dispose()
-            dataReader.Close()
-            KONT.Close()
-            KONT.Dispose()
-            KONT2.Close()
-            KONT2.Dispose()
+                            ARATUT = Trim(dataReader("FisTipi").ToString)
+                            YeniFisNo = Trim(dataReader("FisNo").ToString)
+                            Dim sayi2 As Integer
+                            Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
+                            cmd12.Parameters.AddWithValue("@FisNo", sayac)
+                            cmd12.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
+                            sayi2 = cmd12.ExecuteNonQuery()
+                            cmd12.Parameters.Clear()
+                            cmd12.Dispose()
+                        End If
+
+
+                        sayi1 += 1
+                    End While
+
+                    Islem.Commit()
+                    cmd.Dispose()
+                    dataReader.Close()
+                    KONT.Close()
+                    KONT.Dispose()
+                    KONT2.Close()
+                    KONT2.Dispose()
+                End Using
+            End Using
         End If
 
 
@@ -146,40 +146,45 @@ Public Class MUHFISNODUZENLEME
                 Exit Sub
             End If
             SORGU = "select Tarih from [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] where Tarih>=" & TARIHFORMATI(TARIH1) & " and Tarih<=" & TARIHFORMATI(TARIH2) & " " & FISTIPI & " group by Tarih ORDER BY Tarih"
-            Dim KONT As SqlConnection = New SqlConnection(CONNECTION)
-            If KONT.State = ConnectionState.Closed Then
-                KONT.Open()
-            End If
-            Dim KONT2 As SqlConnection = New SqlConnection(CONNECTION)
-            If KONT2.State = ConnectionState.Closed Then
-                KONT2.Open()
-            End If
-            Dim cmd As SqlCommand = New SqlCommand(SORGU, KONT)
-            ' The parameter is added unconditionally because the check above guarantees the filter
-            ' clause is present.
-            cmd.Parameters.AddWithValue("@FisTipi", Combo2.Text)
-            Dim dataReader As SqlDataReader = cmd.ExecuteReader()
-            ' The daily method always counts from 1 and ignores Text5. For example, days 1, 3 and
-            ' 4 in the range get 1, 2 and 3.
-            Dim sayac As Double = 1
+            Using KONT As SqlConnection = New SqlConnection(CONNECTION)
+                If KONT.State = ConnectionState.Closed Then
+                    KONT.Open()
+                End If
+                Using KONT2 As SqlConnection = New SqlConnection(CONNECTION)
+                    If KONT2.State = ConnectionState.Closed Then
+                        KONT2.Open()
+                    End If
+                    Dim Islem As SqlTransaction = KONT2.BeginTransaction()
+                    Dim cmd As SqlCommand = New SqlCommand(SORGU, KONT)
+                    ' The parameter is added unconditionally because the check above guarantees the filter
+                    ' clause is present.
+                    cmd.Parameters.AddWithValue("@FisTipi", Combo2.Text)
+                    Dim dataReader As SqlDataReader = cmd.ExecuteReader()
+                    ' The daily method always counts from 1 and ignores Text5. For example, days 1, 3 and
+                    ' 4 in the range get 1, 2 and 3.
+                    Dim sayac As Double = 1
 
-            While dataReader.Read = True
-                Dim sayi2 As Integer
-                Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Tarih=@Tarih ", KONT2)
-                cmd12.Parameters.AddWithValue("@FisNo", sayac)
-                cmd12.Parameters.AddWithValue("@Tarih", CDate(dataReader("Tarih").ToString))
-                sayi2 = cmd12.ExecuteNonQuery()
-                cmd12.Parameters.Clear()
-                cmd12.Dispose()
-                sayac += 1
-            End While
+                    While dataReader.Read = True
+                        Dim sayi2 As Integer
+                        Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Tarih=@Tarih " & FISTIPI, KONT2, Islem)
+                        cmd12.Parameters.AddWithValue("@FisNo", sayac)
+                        cmd12.Parameters.AddWithValue("@FisTipi", Combo2.Text)
+                        cmd12.Parameters.AddWithValue("@Tarih", CDate(dataReader("Tarih").ToString))
+                        sayi2 = cmd12.ExecuteNonQuery()
+                        cmd12.Parameters.Clear()
+                        cmd12.Dispose()
+                        sayac += 1
+                    End While
 
-            cmd.Dispose()
-            dataReader.Close()
-            KONT.Close()
-            KONT.Dispose()
-            KONT2.Close()
-            KONT2.Dispose()
+                    Islem.Commit()
+                    cmd.Dispose()
+                    dataReader.Close()
+                    KONT.Close()
+                    KONT.Dispose()
+                    KONT2.Close()
+                    KONT2.Dispose()
+                End Using
+            End Using
         End If
 
         MsgBox("İşlem Tamamlanmıştır", MsgBoxStyle.Information)

@@ -33,6 +33,8 @@ Public Class SIRKETACILIS
         ' Sirketler record are removed even when some drops fail.
         On Error Resume Next
 
+        ' Nothing is selected when the grid is empty, so there is no company to delete.
+        If dataGridView1.CurrentRow Is Nothing Then Exit Sub
         ' Cell 0 is SirketKod, the code that names the company's schema and login.
         Dim SK As String = dataGridView1.Rows(dataGridView1.CurrentRow.Index).Cells(0).Value
 

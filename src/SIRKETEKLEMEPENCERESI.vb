@@ -74,7 +74,6 @@ Public Class SIRKETEKLEMEPENCERESI
         Dim SirketKoduMetin As String = Replace(SirketKoduAdi, "'", "''")
         Dim SirketKodu As String = Replace(SirketKoduAdi, "]", "]]")
         TablodaInsertDeleteUpdate("Exec sp_addlogin '" & SirketKoduMetin & "','" & USERPWD & "','" & DATABASENAME & "'")
-        TablodaInsertDeleteUpdate("Exec sp_addsrvrolemember '" & SirketKoduMetin & "','sysadmin'")
         TablodaInsertDeleteUpdate("Exec sp_grantdbaccess '" & SirketKoduMetin & "','" & SirketKoduMetin & "' ")
 
         TablodaInsertDeleteUpdate("CREATE TABLE [" & DATABASENAME & "].[" & SirketKodu & "].[CariHesapIslemleri] ([EvrakNo] [nvarchar] (17) COLLATE Turkish_CI_AS NOT NULL ,[Seri] [nvarchar] (4) COLLATE Turkish_CI_AS NOT NULL ,[IdNo] [numeric](18, 0) NOT NULL ,[Tarih] [datetime] NULL , [OpsiyonGunu] [money] NULL ,   [VadeTarihi] [datetime] NULL ,[IslemTuru] [nvarchar] (6) COLLATE Turkish_CI_AS not NULL ,[IslemTipi] [nvarchar] (40) COLLATE Turkish_CI_AS NULL ,[KaynakEvrakTipi] [nvarchar] (40) COLLATE Turkish_CI_AS NOT NULL ,[HesapKodu] [nvarchar] (20) COLLATE Turkish_CI_AS NOT NULL ,[HesapAdi] [nvarchar] (50) COLLATE Turkish_CI_AS NOT NULL ,[DovizTL] [nvarchar] (5) COLLATE Turkish_CI_AS NULL ,[Tutar] [money] NULL ,[DovizCinsi] [nvarchar] (20) COLLATE Turkish_CI_AS NULL ,[DovizKuru] [money] NULL , [DovizTutar] [money] NULL ,[KDVTutar] [money] NULL , [OTVTutar] [money] NULL ,[IskontoTutar] [money] NULL , [PesinVadeli] [nvarchar] (20) COLLATE Turkish_CI_AS NULL ,[KarsiHesapKodu] [nvarchar] (20) COLLATE Turkish_CI_AS NULL , [KarsiHesapAdi] [nvarchar] (50) COLLATE Turkish_CI_AS NULL , [BakiyeEtkisi] [nvarchar] (3) COLLATE Turkish_CI_AS NULL , [Kod1] [varchar] (20) COLLATE Turkish_CI_AS NULL ,[Kod2] [varchar] (20) COLLATE Turkish_CI_AS NULL ,[Kod3] [varchar] (20) COLLATE Turkish_CI_AS NULL ,[Kod4] [varchar] (20) COLLATE Turkish_CI_AS NULL ,[Kod5] [varchar] (20) COLLATE Turkish_CI_AS NULL , [Aciklama] [nvarchar] (100) COLLATE Turkish_CI_AS NULL ,[Kaydeden] [nvarchar] (20) COLLATE Turkish_CI_AS NOT NULL ,[KayitTarihi] [datetime] NULL ,[Degistiren] [nvarchar] (20) COLLATE Turkish_CI_AS NULL ,[DegisiklikTarihi] [datetime] NULL ,[IDHesapKodu] [nvarchar] (20) COLLATE Turkish_CI_AS NULL, [Row_ID] [numeric](18, 0) IDENTITY (1, 1) NOT NULL) ON [PRIMARY]")
@@ -338,7 +337,7 @@ Public Class SIRKETEKLEMEPENCERESI
         TablodaInsertDeleteUpdate("ALTER TABLE [" & DATABASENAME & "].[" & SirketKodu & "].[MuhasebeIsletme] ADD CONSTRAINT MuhasebeIsletmeINDEXX PRIMARY KEY CLUSTERED (BordroNo,EvrakNo,IslemTipi,IsletmeKodu,Row_ID) ON [PRIMARY]")
 
         TablodaInsertDeleteUpdate("insert into dbo.Sirketler ([SirketKod],[SirketAdi],[SirketUzunAdi],[Sifre],[Durumu],[Donemi]) values ('" & SirketKoduMetin & "','" & Replace(Trim(Text2.Text), "'", "''") & "','" & Replace(Trim(Text1.Text), "'", "''") & "','','Aktif','01.01." & Date.Now.Year & "')")
-        MsgBox("Şirket Açılış İşlemleri Tamamlanmıştır..!", MsgBoxStyle.Critical, "ARAS")
+        MsgBox("Şirket Açılış İşlemleri Tamamlanmıştır..!", MsgBoxStyle.Information, "ARAS")
         Me.Close()
         SIRKETACILIS.Listele()
 

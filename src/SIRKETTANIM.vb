@@ -29,8 +29,6 @@ Public Class SIRKETTANIM
     End Function
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Any statement below that raises an error is skipped and the next one still runs.
-        On Error Resume Next
         If Combo1.Text = "" Then
             MsgBox("Lütfen Şirket Seçiniz!", MsgBoxStyle.Critical, "Şirket Adı Kontrolü")
             Exit Sub
@@ -52,16 +50,22 @@ Public Class SIRKETTANIM
         End If
 
         If MsgBox("Şirket Tanımları Değişecek. Onaylıyormusunuz?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "ARAS") = MsgBoxResult.Yes Then
-            ' The company code is taken as the first three characters of the item text built in
-            ' the Load handler ("code - name"), so this assumes three-character codes. Deleting
-            ' before inserting keeps at most one row per company and setting.
-            ClassFunction.TablodaInsertDeleteUpdate("Delete from dbo.TANIMLAR WHERE IslemTuru='Şirket' and FormTuru='Şirket' and TanimTuru='Onay Tarihi' and  SirketKod='" & SqlMetni(Microsoft.VisualBasic.Left(Trim(Combo1.Text), 3)) & "'")
-            ' The date is saved as the picker's short-format text, which depends on the current
-            ' culture, and is read back through Text.
-            ClassFunction.TablodaInsertDeleteUpdate("insert into dbo.TANIMLAR ([IslemTuru],[FormTuru],[TanimTuru],[SirketKod],[Tanim]) values ('Şirket','Şirket','Onay Tarihi','" & SqlMetni(Microsoft.VisualBasic.Left(Trim(Combo1.Text), 3)) & "','" & SqlMetni(Trim(DateTimePicker1.Text)) & "')")
-            ClassFunction.TablodaInsertDeleteUpdate("Delete from dbo.TANIMLAR WHERE IslemTuru='Şirket' and FormTuru='Şirket' and TanimTuru='AktifPasif' and  SirketKod='" & SqlMetni(Microsoft.VisualBasic.Left(Trim(Combo1.Text), 3)) & "'")
-            ClassFunction.TablodaInsertDeleteUpdate("insert into dbo.TANIMLAR ([IslemTuru],[FormTuru],[TanimTuru],[SirketKod],[Tanim]) values ('Şirket','Şirket','AktifPasif','" & SqlMetni(Microsoft.VisualBasic.Left(Trim(Combo1.Text), 3)) & "','" & AKTIFPASIF & "')")
-            ClassFunction.TablodaInsertDeleteUpdate("Update dbo.Sirketler set Durumu='" & AKTIFLIK & "' WHERE SirketKod='" & SqlMetni(Microsoft.VisualBasic.Left(Combo1.Text, 3)) & "'")
+            ' The deletes and inserts share one transaction, so a failing insert leaves the saved rows as they were.
+            Using Baglanti As New SqlConnection(CONNECTION)
+                Baglanti.Open()
+                Dim Islem As SqlTransaction = Baglanti.BeginTransaction()
+                ' The company code is taken as the first three characters of the item text built in
+                ' the Load handler ("code - name"), so this assumes three-character codes. Deleting
+                ' before inserting keeps at most one row per company and setting.
+                ClassFunction.TablodaInsertDeleteUpdate("Delete from dbo.TANIMLAR WHERE IslemTuru='Şirket' and FormTuru='Şirket' and TanimTuru='Onay Tarihi' and  SirketKod='" & SqlMetni(Microsoft.VisualBasic.Left(Trim(Combo1.Text), 3)) & "'", Islem)
+                ' The date is saved as the picker's short-format text, which depends on the current
+                ' culture, and is read back through Text.
+                ClassFunction.TablodaInsertDeleteUpdate("insert into dbo.TANIMLAR ([IslemTuru],[FormTuru],[TanimTuru],[SirketKod],[Tanim]) values ('Şirket','Şirket','Onay Tarihi','" & SqlMetni(Microsoft.VisualBasic.Left(Trim(Combo1.Text), 3)) & "','" & SqlMetni(Trim(DateTimePicker1.Text)) & "')", Islem)
+                ClassFunction.TablodaInsertDeleteUpdate("Delete from dbo.TANIMLAR WHERE IslemTuru='Şirket' and FormTuru='Şirket' and TanimTuru='AktifPasif' and  SirketKod='" & SqlMetni(Microsoft.VisualBasic.Left(Trim(Combo1.Text), 3)) & "'", Islem)
+                ClassFunction.TablodaInsertDeleteUpdate("insert into dbo.TANIMLAR ([IslemTuru],[FormTuru],[TanimTuru],[SirketKod],[Tanim]) values ('Şirket','Şirket','AktifPasif','" & SqlMetni(Microsoft.VisualBasic.Left(Trim(Combo1.Text), 3)) & "','" & AKTIFPASIF & "')", Islem)
+                ClassFunction.TablodaInsertDeleteUpdate("Update dbo.Sirketler set Durumu='" & AKTIFLIK & "' WHERE SirketKod='" & SqlMetni(Microsoft.VisualBasic.Left(Combo1.Text, 3)) & "'", Islem)
+                Islem.Commit()
+            End Using
         End If
     End Sub
 

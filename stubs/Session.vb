@@ -38,6 +38,7 @@ Public Class Session
                     Case &H10 : If Not Login(message) Then Exit Do
                     Case &H1 : Execute(Encoding.Unicode.GetString(message, HeadersLength(message), message.Length - HeadersLength(message)), Nothing)
                     Case &H3 : Rpc(message)
+                    Case &HE : Transaction(message)
                     Case &H6 : Send(Done(&H20, 0))
                 End Select
             Loop
@@ -179,6 +180,24 @@ Public Class Session
         End While
         Dim parameters = values.Skip(2).ToDictionary(Function(p) p.Key, Function(p) p.Value, StringComparer.OrdinalIgnoreCase)
         Execute(CStr(values(0).Value), parameters)
+    End Sub
+
+    ''' <summary>A transaction manager request: begin (5), commit (7) or roll back (8), each as the same statement in PostgreSQL.</summary>
+    Private Sub Transaction(message As Byte())
+        Dim request = BitConverter.ToUInt16(message, HeadersLength(message))
+        Dim descriptor = {CByte(8)}.Concat(BitConverter.GetBytes(CLng(Postgres.ProcessID))).ToArray()
+        Dim reply As New MemoryStream
+        Try
+            Using command As New NpgsqlCommand(If(request = 5, "begin", If(request = 7, "commit", "rollback")), Postgres)
+                command.ExecuteNonQuery()
+            End Using
+            If request = 5 Then reply.Write(EnvChange(8, descriptor, {0})) Else reply.Write(EnvChange(If(request = 7, CByte(9), CByte(10)), {0}, descriptor))
+            reply.Write(Done(0, 0))
+        Catch ex As PostgresException
+            WriteError(reply, 50000, 16, ex.MessageText)
+            reply.Write(Done(DoneError, 0))
+        End Try
+        Send(reply.ToArray())
     End Sub
 
     Private Shared Function ReadValue(r As BinaryReader) As Object

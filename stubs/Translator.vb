@@ -66,7 +66,6 @@ Public Module Translator
             Next
             Select Case exec.Groups(1).Value.ToLowerInvariant()
                 Case "sp_addlogin" : Return {$"create role {Id(args(0))} login password {Quote(args(1))}"}
-                Case "sp_addsrvrolemember" : Return {$"alter role {Id(args(0))} superuser"}
                 Case "sp_grantdbaccess" : Return {$"create schema {Id(args.Last())} authorization {Id(args(0))}", $"comment on schema {Id(args.Last())} is {Quote(args.Last())}"}
                 Case "sp_revokedbaccess" : Return {$"drop schema {Id(args(0))}"}
                 Case "sp_droplogin" : Return {$"drop role {Id(args(0))}"}

@@ -18,6 +18,17 @@ Public Class DefterTests
         Assert.Equal({"600 Satış Alacak 100", "600 Satış Alacak 50"}, Fisler("H02"))
     End Sub
 
+    Public Sub FisBirlestirmeHatadaSatirlariSilmez()
+        SirketEkle("H03", "Sınırlı")
+        Fis("H03", "600", "2026-03-01", 1, "Satış", "Alacak", "Mahsup", 100)
+        Fis("H03", "600", "2026-03-01", 1, "Satış", "Alacak", "Mahsup", 50)
+        Calistir("alter table [H03].[MuhasebeIslemleri] add constraint TutarSiniri check (Tutar < 150)")
+        Formlar.FISBIRLESTIRME.Show()
+        SirketSec(Formlar.FISBIRLESTIRME.Combo1, "H03")
+        Basarisiz(Sub() Kullanici.Yap(AddressOf Formlar.FISBIRLESTIRME.Button1.PerformClick))
+        Assert.Equal({"600 Satış Alacak 100", "600 Satış Alacak 50"}, Fisler("H03"))
+    End Sub
+
     Public Sub FisBirlestirmeSirketSecilmedenReddedilir()
         Formlar.FISBIRLESTIRME.Show()
         Assert.Equal({"Lütfen Kaynak Şirket Seçiniz!"}, Kullanici.Yap(AddressOf Formlar.FISBIRLESTIRME.Button1.PerformClick))
@@ -64,6 +75,13 @@ Public Class DefterTests
         Devret("J01", "J02", False)
         Dim Tarih = New Date(2026, 3, 5).ToString()
         Assert.Equal({$"100 Borç 250 250 0 Kapanış 42 8 {Tarih} 05.03.2026 ADMIN", $"999 Borç 1 1 0 Mahsup 41 7 {New Date(2026, 1, 1)}  "}, Fisler("J02", DevirSutunlari))
+    End Sub
+
+    Public Sub DevirHatadaHedefeHicYazmaz()
+        DevirVerisi("L01", "L02")
+        Calistir("alter table [L02].[MuhasebeIslemleri] add constraint HesapSiniri check (HesapKodu <> '320')")
+        Basarisiz(Sub() Devret("L01", "L02", True))
+        Assert.Equal("1", Deger("select count(*) from [L02].[MuhasebeIslemleri]"))
     End Sub
 
     Public Sub DevirSirketSecilmedenReddedilir()

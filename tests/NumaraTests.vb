@@ -25,6 +25,19 @@ Public Class NumaraTests
         Next
     End Sub
 
+    Public Sub CekSenetHatadaNumaralariKaristirmaz()
+        SirketEkle("Q03", "Sınırlı")
+        For Each No In {12, 5, 9}
+            Calistir($"insert into [Q03].[AlinanCekler] ([EvrakNo], [VadeTarihi], [IDCek]) values ({No}, '2026-04-01', 1)")
+        Next
+        Calistir("alter table [Q03].[AlinanCekler] add constraint EvrakSiniri check (EvrakNo <> 2)")
+        Formlar.CEKSENETNODUZENLEME.Show()
+        Formlar.CEKSENETNODUZENLEME.Combo3.SelectedIndex = 0
+        SirketSec(Formlar.CEKSENETNODUZENLEME.Combo1, "Q03")
+        Basarisiz(Sub() Kullanici.Yap(AddressOf Formlar.CEKSENETNODUZENLEME.Button1.PerformClick))
+        Assert.Equal("12 5 9", Sutun("Q03", "AlinanCekler", "EvrakNo"))
+    End Sub
+
     Public Sub CekSenetTipVeSirketSecilmedenReddedilir()
         SirketEkle("Q02", "Seçilmeyen")
         Formlar.CEKSENETNODUZENLEME.Show()
@@ -43,6 +56,7 @@ Public Class NumaraTests
         Pencere.Show()
         If kod <> "" Then SirketSec(Pencere.Combo1, kod)
         If tipi <> "" Then Pencere.OzelCombobox1.SelectedItem = tipi
+        Pencere.MaskEdBox1.Value = New Date(2026, 1, 1)
         Pencere.Text5.Text = baslangic
         Dim Mesajlar = Kullanici.Yap(AddressOf Pencere.Button1.PerformClick)
         Pencere.Close()
@@ -55,11 +69,15 @@ Public Class NumaraTests
         Isletme("R01", "Satış", "2026-01-02", 7)
         Isletme("R01", "Alım", "2026-01-03", 7)
         Isletme("R01", "Satış", "2026-01-02", 7)
+        Isletme("R01", "Satış", "2025-12-31", 3)
         Assert.Equal({"İşlem Tamamlanmıştır"}, IsletmeDuzenle("R01", "Satış", "100"))
-        Assert.Equal("101 100 100", Sutun("R01", "MuhasebeIsletme", "EvrakNo", "IslemTipi = 'Satış'"))
+        Assert.Equal("101 100 100 3", Sutun("R01", "MuhasebeIsletme", "EvrakNo", "IslemTipi = 'Satış'"))
         Assert.Equal("7", Sutun("R01", "MuhasebeIsletme", "EvrakNo", "IslemTipi = 'Alım'"))
         IsletmeDuzenle("R01", "Alım", "")
         Assert.Equal("1", Sutun("R01", "MuhasebeIsletme", "EvrakNo", "IslemTipi = 'Alım'"))
+        ' The start number box keeps digits alone, whatever is put in it.
+        IsletmeDuzenle("R01", "Alım", "5x")
+        Assert.Equal("5", Sutun("R01", "MuhasebeIsletme", "EvrakNo", "IslemTipi = 'Alım'"))
     End Sub
 
     Public Sub IsletmeSirketVeTipSecilmedenReddedilir()
@@ -95,14 +113,24 @@ Public Class NumaraTests
         Assert.Equal("1 1 2 8 9", Sutun("S01", "MuhasebeIslemleri", "FisNo"))
     End Sub
 
+    Public Sub FisNoHatadaNumaralariKorurVeBasariDemez()
+        SirketEkle("S03", "Sınırlı")
+        Fis("S03", "100", "2026-03-02", 7, "a", "Borç", "Mahsup", 1)
+        Fis("S03", "100", "2026-03-03", 9, "b", "Borç", "Mahsup", 1)
+        Calistir("alter table [S03].[MuhasebeIslemleri] add constraint FisSiniri check (FisNo <> 2)")
+        Basarisiz(Sub() FisNoDuzenle("S03", 0, "Mahsup", "1"))
+        Assert.Equal("7 9", Sutun("S03", "MuhasebeIslemleri", "FisNo"))
+    End Sub
+
     Public Sub FisNoHerGuneYeniNumaraVerirFisTipsizReddedilir()
         SirketEkle("S02", "Günlük")
         For Each Gun In {4, 1, 3, 1}
             Fis("S02", "100", $"2026-03-0{Gun}", 50 + Gun, "a", "Borç", "Mahsup", 1)
         Next
+        Fis("S02", "100", "2026-03-01", 60, "b", "Borç", "Tahsil", 1)
         Assert.Equal({"Lütfen Fiştipi Seçiniz!"}, FisNoDuzenle("S02", 1, "", ""))
-        Assert.Equal("54 51 53 51", Sutun("S02", "MuhasebeIslemleri", "FisNo"))
+        Assert.Equal("54 51 53 51 60", Sutun("S02", "MuhasebeIslemleri", "FisNo"))
         Assert.Equal({"İşlem Tamamlanmıştır"}, FisNoDuzenle("S02", 1, "Mahsup", ""))
-        Assert.Equal("3 1 2 1", Sutun("S02", "MuhasebeIslemleri", "FisNo"))
+        Assert.Equal("3 1 2 1 60", Sutun("S02", "MuhasebeIslemleri", "FisNo"))
     End Sub
 End Class

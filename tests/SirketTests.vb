@@ -6,7 +6,7 @@ Public Class SirketTests
         Assert.Equal("Aktif", Deger("select Durumu from dbo.Sirketler where SirketKod='A01'"))
         Assert.Equal("01.01." & Date.Now.Year, Deger("select Donemi from dbo.Sirketler where SirketKod='A01'"))
         Assert.Equal(True, Liste().Contains("A01 Birinci") AndAlso Liste().Contains("A02 İkinci"))
-        Assert.Equal("1", Deger("select count(*) from pg_roles where rolname = 'a01' and rolsuper"))
+        Assert.Equal("1", Deger("select count(*) from pg_roles where rolname = 'a01' and not rolsuper"))
         Assert.Equal("A01", Deger("select name from sysusers where name = 'A01'"))
         Assert.Equal("51", Deger("select count(*) from information_schema.tables where table_schema = 'a01'"))
         Assert.Equal("45", Deger("select count(*) from pg_indexes where schemaname = 'a01'"))
@@ -53,17 +53,24 @@ Public Class SirketTests
         Assert.Equal(True, Liste().Contains("D01 Sonraki"))
     End Sub
 
+    Private Const MasterBaglantilari = "select count(*) from pg_stat_activity where datname = 'master'"
+
     Public Sub DegistirBosAdiReddeder()
         SirketEkle("E01", "Adlı")
         Sec("E01")
+        Dim Onceki = Deger(MasterBaglantilari)
         Dim Mesajlar = Kullanici.Yap(AddressOf Formlar.SIRKETACILIS.ToolStripButton1.PerformClick, New Action(Of Form)(
             Sub(f)
                 Dim Pencere = CType(f, SIRKETDEGISTIRMEPENCERESI)
                 Pencere.Text2.Text = ""
-                Pencere.Button1.PerformClick()
+                For i = 1 To 5
+                    Pencere.Button1.PerformClick()
+                Next
                 Pencere.Close()
             End Sub))
-        Assert.Equal({"Şirket Kısa Adı Boş Geçilemez!"}, Mesajlar)
+        Assert.Equal(Enumerable.Repeat("Şirket Kısa Adı Boş Geçilemez!", 5), Mesajlar)
+        ' Each click's master connection goes back to the pool, so no click opens one more.
+        Assert.Equal(True, CInt(Deger(MasterBaglantilari)) <= CInt(Onceki))
         Assert.Equal("Adlı", Deger("select SirketAdi from dbo.Sirketler where SirketKod = 'E01'"))
     End Sub
 

@@ -48,6 +48,18 @@ Public Class TransferTests
         Assert.Equal("1|1|1|1", Projeler("N02"))
     End Sub
 
+    Public Sub TaahhutTransferiHatadaHicKopyalamazVeYinelenebilir()
+        SirketEkle("N03", "Kaynak")
+        SirketEkle("N04", "Hedef")
+        Proje("N03", "P1", "False", 5000)
+        Calistir("alter table [N04].[ProjeGorevler] add constraint GorevSiniri check (TaskName <> 'Görev P1')")
+        Basarisiz(Sub() Aktar("N03", "N04"))
+        Assert.Equal("0|0|0|0", Projeler("N04"))
+        Calistir("update [N03].[ProjeGorevler] set TaskName = 'Görev P1.1'")
+        Assert.Equal({"İşlem Tamamlanmıştır"}, Aktar("N03", "N04"))
+        Assert.Equal("1|1|1|1", Projeler("N04"))
+    End Sub
+
     Private Function KullaniciDegistir(ilk As String, ikinci As String, gorevler As Boolean, yetkiler As Boolean) As List(Of String)
         Formlar.KULLANICIDEVIR.Show()
         If ilk <> "" Then Formlar.KULLANICIDEVIR.Combo1.SelectedItem = ilk

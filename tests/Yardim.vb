@@ -28,6 +28,16 @@ Module Yardim
             End Sub), cevap)
     End Function
 
+    ''' <summary>Runs what the user does (a Kullanici.Yap) where a failing statement must stop the job.</summary>
+    Sub Basarisiz(eylem As Action)
+        Try
+            eylem()
+        Catch ex As SqlClient.SqlException
+            Return
+        End Try
+        Throw New Exception("expected the action to fail")
+    End Sub
+
     ''' <summary>The codes and names that the Şirketler list shows.</summary>
     Function Liste() As List(Of String)
         Return Formlar.SIRKETACILIS.dataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value & " " & r.Cells(1).Value)).ToList()
