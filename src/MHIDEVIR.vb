@@ -56,138 +56,134 @@ Public Class MHIDEVIR
 " GROUP BY  HesapKodu, HesapAdi,HesapKodu, HesapAdi"
 
         End If
-        Using baglanti As New SqlClient.SqlConnection(CONNECTION)
-            If baglanti.State = ConnectionState.Closed Then
-                baglanti.Open()
+        Dim baglanti As New SqlClient.SqlConnection(CONNECTION)
+        If baglanti.State = ConnectionState.Closed Then
+            baglanti.Open()
+        End If
+        ' A second connection is opened because the reader keeps the first one busy until it is
+        ' closed. The inserts cannot run on it meanwhile.
+        Dim baglanti1 As New SqlClient.SqlConnection(CONNECTION)
+        If baglanti1.State = ConnectionState.Closed Then
+            baglanti1.Open()
+        End If
+
+        Dim komut As New SqlClient.SqlCommand(action, baglanti)
+        ' The timeout is in seconds, so this leaves the query practically unbounded.
+        komut.CommandTimeout = 1000000
+        Dim reader As SqlClient.SqlDataReader = komut.ExecuteReader()
+
+        Dim Bakiye As Double
+        ' The next FisNo and MaddeNo are read once, before the loop. Every line of one run shares
+        ' them. Example: a maximum FisNo of 41 gives 42 to all lines.
+        Dim FisNo As Double = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(FisNo), 0) AS SonFisNo FROM [" & vt2 & "].[MuhasebeIslemleri]")
+        FisNo = FisNo + 1
+        Dim MaddeNo As Double = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(MaddeNo), 0) AS SonMaddeNo FROM [" & vt2 & "].[MuhasebeIslemleri]")
+        MaddeNo = MaddeNo + 1
+        Dim sEvrakTipi As String
+
+        While reader.Read()
+            ' The value goes through its string form, so the conversion to Double follows the
+            ' current culture.
+            Bakiye = reader("Bakiye").ToString
+            Dim borcpara As Double = 0
+            Dim alacakpara As Double = 0
+            Dim mon As String = ""
+            sEvrakTipi = ""
+            ' The query excludes zero, so anything not positive here is a credit balance.
+            If Bakiye > 0 Then
+                mon = "Borç"
+                borcpara = Math.Abs(Bakiye)
+            Else
+                mon = "Alacak"
+                alacakpara = Math.Abs(Bakiye)
             End If
-            ' A second connection is opened because the reader keeps the first one busy until it is
-            ' closed. The inserts cannot run on it meanwhile.
-            Using baglanti1 As New SqlClient.SqlConnection(CONNECTION)
-                If baglanti1.State = ConnectionState.Closed Then
-                    baglanti1.Open()
+            ' Tutar is always stored positive, and the direction is carried by IslemTuru and the
+            ' Borc/Alacak columns.
+            Bakiye = Math.Abs(Bakiye)
+            Dim komutx As SqlClient.SqlCommand = New SqlClient.SqlCommand("INSERT INTO [" & vt2 & "].[MuhasebeIslemleri]([HesapKodu], [HesapAdi], [Tarih], [FisNo], [MaddeNo], " & _
+            "[VadeTarihi], [Aciklama], [IslemTuru], [FisTipi], [MasrafMerkeziKodu], [MasrafMerkeziAdi], [FisKodu], [Kod1], [Kod2], [Kod3], " & _
+                "[EvrakTipi], [EvrakNo], [EvrakTarihi], [EvrakHesapKodu], [EvrakHesapAdi], [Miktar], [Tutar], [BorcTutar], [AlacakTutar], [DovizTL], " & _
+                "[DovizCinsi], [DovizKuru], [DovizTutar], [DovizBorcTutar], [DovizAlacakTutar], [Ay], [Kaydeden], [KayitTarihi], [Degistiren], " & _
+                "[DegisiklikTarihi], [IDHesapKodu]) " & _
+                " VALUES(@HesapKodu, @HesapAdi, @Tarih, @FisNo, @MaddeNo, @VadeTarihi, @Aciklama, " & _
+                "@IslemTuru, @FisTipi, @MasrafMerkeziKodu, @MasrafMerkeziAdi, @FisKodu, @Kod1, @Kod2, @Kod3, @EvrakTipi, @EvrakNo, @EvrakTarihi, " & _
+                "@EvrakHesapKodu, @EvrakHesapAdi, @Miktar, @Tutar, @BorcTutar, @AlacakTutar, @DovizTL, @DovizCinsi, @DovizKuru, @DovizTutar, " & _
+                "@DovizBorcTutar, @DovizAlacakTutar, @Ay, @Kaydeden, @KayitTarihi, @Degistiren, @DegisiklikTarihi, @IDHesapKodu)", baglanti1)
+
+            komutx.Parameters.AddWithValue("@HesapKodu", Trim(reader("HesapKodu").ToString))
+            komutx.Parameters.AddWithValue("@HesapAdi", Trim(reader("HesapAdi").ToString))
+            komutx.Parameters.AddWithValue("@FisNo", FisNo)
+            komutx.Parameters.AddWithValue("@MaddeNo", MaddeNo)
+            komutx.Parameters.AddWithValue("@MasrafMerkeziKodu", " ")
+            komutx.Parameters.AddWithValue("@MasrafMerkeziAdi", " ")
+            komutx.Parameters.AddWithValue("@FisKodu", " ")
+            komutx.Parameters.AddWithValue("@EvrakTipi", " ")
+            komutx.Parameters.AddWithValue("@EvrakNo", " ")
+            komutx.Parameters.AddWithValue("@EvrakTarihi", " ")
+            komutx.Parameters.AddWithValue("@EvrakHesapKodu", " ")
+            komutx.Parameters.AddWithValue("@EvrakHesapAdi", " ")
+            komutx.Parameters.AddWithValue("@Tutar", Bakiye)
+            komutx.Parameters.AddWithValue("@Miktar", 0)
+            ' A closing entry swaps the sides so that it cancels the balance. With -250, opening
+            ' writes AlacakTutar 250, and closing writes BorcTutar 250 with IslemTuru 'Borç'.
+            If RadioButton1.Checked = True Then
+                komutx.Parameters.AddWithValue("@BorcTutar", borcpara)
+                komutx.Parameters.AddWithValue("@AlacakTutar", alacakpara)
+            Else
+                komutx.Parameters.AddWithValue("@AlacakTutar", borcpara)
+                komutx.Parameters.AddWithValue("@BorcTutar", alacakpara)
+            End If
+
+            komutx.Parameters.AddWithValue("@DovizBorcTutar", 0)
+            komutx.Parameters.AddWithValue("@DovizAlacakTutar", 0)
+            komutx.Parameters.AddWithValue("@Aciklama", "Devir İşlemi")
+            ' The picker text is parsed with the current culture.
+            komutx.Parameters.AddWithValue("@Tarih", CDate(MaskEdBox1.Text))
+            komutx.Parameters.AddWithValue("@VadeTarihi", CDate(MaskEdBox1.Text).ToString("dd.MM.yyyy"))
+            If RadioButton1.Checked = True Then
+                komutx.Parameters.AddWithValue("@FisTipi", "Açılış")
+            Else
+                komutx.Parameters.AddWithValue("@FisTipi", "Kapanış")
+            End If
+            If RadioButton1.Checked = True Then
+                komutx.Parameters.AddWithValue("@IslemTuru", mon)
+            Else
+                If mon = "Borç" Then
+                    komutx.Parameters.AddWithValue("@IslemTuru", "Alacak")
                 End If
-                Dim Islem As SqlClient.SqlTransaction = baglanti1.BeginTransaction()
+                If mon = "Alacak" Then
+                    komutx.Parameters.AddWithValue("@IslemTuru", "Borç")
+                End If
+            End If
 
-                Dim komut As New SqlClient.SqlCommand(action, baglanti)
-                ' The timeout is in seconds, so this leaves the query practically unbounded.
-                komut.CommandTimeout = 1000000
-                Dim reader As SqlClient.SqlDataReader = komut.ExecuteReader()
+            komutx.Parameters.AddWithValue("@DovizTL", "TL")
+            komutx.Parameters.AddWithValue("@DovizCinsi", " ")
+            komutx.Parameters.AddWithValue("@DovizKuru", 0)
+            komutx.Parameters.AddWithValue("@DovizTutar", 0)
+            komutx.Parameters.AddWithValue("@Kod1", " ")
+            komutx.Parameters.AddWithValue("@Kod2", " ")
+            komutx.Parameters.AddWithValue("@Kod3", "0")
+            komutx.Parameters.AddWithValue("@Ay", MaskEdBox1.Value.Month)
 
-                Dim Bakiye As Double
-                ' The next FisNo and MaddeNo are read once, before the loop. Every line of one run shares
-                ' them. Example: a maximum FisNo of 41 gives 42 to all lines.
-                Dim FisNo As Double = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(FisNo), 0) AS SonFisNo FROM [" & vt2 & "].[MuhasebeIslemleri]")
-                FisNo = FisNo + 1
-                Dim MaddeNo As Double = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(MaddeNo), 0) AS SonMaddeNo FROM [" & vt2 & "].[MuhasebeIslemleri]")
-                MaddeNo = MaddeNo + 1
-                Dim sEvrakTipi As String
+            komutx.Parameters.AddWithValue("@Kaydeden", KULLANICI)
+            ' Round-tripping through text keeps only the precision of the default date format, so
+            ' fractions of a second are dropped.
+            komutx.Parameters.AddWithValue("@KayitTarihi", CDate(Now.ToString))
+            komutx.Parameters.AddWithValue("@Degistiren", KULLANICI)
+            komutx.Parameters.AddWithValue("@DegisiklikTarihi", CDate(Now.ToString))
+            komutx.Parameters.AddWithValue("@IDHesapKodu", Trim(reader("HesapKodu").ToString))
 
-                While reader.Read()
-                    ' The value goes through its string form, so the conversion to Double follows the
-                    ' current culture.
-                    Bakiye = reader("Bakiye").ToString
-                    Dim borcpara As Double = 0
-                    Dim alacakpara As Double = 0
-                    Dim mon As String = ""
-                    sEvrakTipi = ""
-                    ' The query excludes zero, so anything not positive here is a credit balance.
-                    If Bakiye > 0 Then
-                        mon = "Borç"
-                        borcpara = Math.Abs(Bakiye)
-                    Else
-                        mon = "Alacak"
-                        alacakpara = Math.Abs(Bakiye)
-                    End If
-                    ' Tutar is always stored positive, and the direction is carried by IslemTuru and the
-                    ' Borc/Alacak columns.
-                    Bakiye = Math.Abs(Bakiye)
-                    Dim komutx As SqlClient.SqlCommand = New SqlClient.SqlCommand("INSERT INTO [" & vt2 & "].[MuhasebeIslemleri]([HesapKodu], [HesapAdi], [Tarih], [FisNo], [MaddeNo], " & _
-                    "[VadeTarihi], [Aciklama], [IslemTuru], [FisTipi], [MasrafMerkeziKodu], [MasrafMerkeziAdi], [FisKodu], [Kod1], [Kod2], [Kod3], " & _
-                        "[EvrakTipi], [EvrakNo], [EvrakTarihi], [EvrakHesapKodu], [EvrakHesapAdi], [Miktar], [Tutar], [BorcTutar], [AlacakTutar], [DovizTL], " & _
-                        "[DovizCinsi], [DovizKuru], [DovizTutar], [DovizBorcTutar], [DovizAlacakTutar], [Ay], [Kaydeden], [KayitTarihi], [Degistiren], " & _
-                        "[DegisiklikTarihi], [IDHesapKodu]) " & _
-                        " VALUES(@HesapKodu, @HesapAdi, @Tarih, @FisNo, @MaddeNo, @VadeTarihi, @Aciklama, " & _
-                        "@IslemTuru, @FisTipi, @MasrafMerkeziKodu, @MasrafMerkeziAdi, @FisKodu, @Kod1, @Kod2, @Kod3, @EvrakTipi, @EvrakNo, @EvrakTarihi, " & _
-                        "@EvrakHesapKodu, @EvrakHesapAdi, @Miktar, @Tutar, @BorcTutar, @AlacakTutar, @DovizTL, @DovizCinsi, @DovizKuru, @DovizTutar, " & _
-                        "@DovizBorcTutar, @DovizAlacakTutar, @Ay, @Kaydeden, @KayitTarihi, @Degistiren, @DegisiklikTarihi, @IDHesapKodu)", baglanti1, Islem)
-
-                    komutx.Parameters.AddWithValue("@HesapKodu", Trim(reader("HesapKodu").ToString))
-                    komutx.Parameters.AddWithValue("@HesapAdi", Trim(reader("HesapAdi").ToString))
-                    komutx.Parameters.AddWithValue("@FisNo", FisNo)
-                    komutx.Parameters.AddWithValue("@MaddeNo", MaddeNo)
-                    komutx.Parameters.AddWithValue("@MasrafMerkeziKodu", " ")
-                    komutx.Parameters.AddWithValue("@MasrafMerkeziAdi", " ")
-                    komutx.Parameters.AddWithValue("@FisKodu", " ")
-                    komutx.Parameters.AddWithValue("@EvrakTipi", " ")
-                    komutx.Parameters.AddWithValue("@EvrakNo", " ")
-                    komutx.Parameters.AddWithValue("@EvrakTarihi", " ")
-                    komutx.Parameters.AddWithValue("@EvrakHesapKodu", " ")
-                    komutx.Parameters.AddWithValue("@EvrakHesapAdi", " ")
-                    komutx.Parameters.AddWithValue("@Tutar", Bakiye)
-                    komutx.Parameters.AddWithValue("@Miktar", 0)
-                    ' A closing entry swaps the sides so that it cancels the balance. With -250, opening
-                    ' writes AlacakTutar 250, and closing writes BorcTutar 250 with IslemTuru 'Borç'.
-                    If RadioButton1.Checked = True Then
-                        komutx.Parameters.AddWithValue("@BorcTutar", borcpara)
-                        komutx.Parameters.AddWithValue("@AlacakTutar", alacakpara)
-                    Else
-                        komutx.Parameters.AddWithValue("@AlacakTutar", borcpara)
-                        komutx.Parameters.AddWithValue("@BorcTutar", alacakpara)
-                    End If
-
-                    komutx.Parameters.AddWithValue("@DovizBorcTutar", 0)
-                    komutx.Parameters.AddWithValue("@DovizAlacakTutar", 0)
-                    komutx.Parameters.AddWithValue("@Aciklama", "Devir İşlemi")
-                    ' The picker text is parsed with the current culture.
-                    komutx.Parameters.AddWithValue("@Tarih", CDate(MaskEdBox1.Text))
-                    komutx.Parameters.AddWithValue("@VadeTarihi", CDate(MaskEdBox1.Text).ToString("dd.MM.yyyy"))
-                    If RadioButton1.Checked = True Then
-                        komutx.Parameters.AddWithValue("@FisTipi", "Açılış")
-                    Else
-                        komutx.Parameters.AddWithValue("@FisTipi", "Kapanış")
-                    End If
-                    If RadioButton1.Checked = True Then
-                        komutx.Parameters.AddWithValue("@IslemTuru", mon)
-                    Else
-                        If mon = "Borç" Then
-                            komutx.Parameters.AddWithValue("@IslemTuru", "Alacak")
-                        End If
-                        If mon = "Alacak" Then
-                            komutx.Parameters.AddWithValue("@IslemTuru", "Borç")
-                        End If
-                    End If
-
-                    komutx.Parameters.AddWithValue("@DovizTL", "TL")
-                    komutx.Parameters.AddWithValue("@DovizCinsi", " ")
-                    komutx.Parameters.AddWithValue("@DovizKuru", 0)
-                    komutx.Parameters.AddWithValue("@DovizTutar", 0)
-                    komutx.Parameters.AddWithValue("@Kod1", " ")
-                    komutx.Parameters.AddWithValue("@Kod2", " ")
-                    komutx.Parameters.AddWithValue("@Kod3", "0")
-                    komutx.Parameters.AddWithValue("@Ay", MaskEdBox1.Value.Month)
-
-                    komutx.Parameters.AddWithValue("@Kaydeden", KULLANICI)
-                    ' Round-tripping through text keeps only the precision of the default date format, so
-                    ' fractions of a second are dropped.
-                    komutx.Parameters.AddWithValue("@KayitTarihi", CDate(Now.ToString))
-                    komutx.Parameters.AddWithValue("@Degistiren", KULLANICI)
-                    komutx.Parameters.AddWithValue("@DegisiklikTarihi", CDate(Now.ToString))
-                    komutx.Parameters.AddWithValue("@IDHesapKodu", Trim(reader("HesapKodu").ToString))
-
-                    ' The inserts share one transaction, committed after the loop. If a row fails, none of
-                    ' the lines reach the target ledger.
-                    k = komutx.ExecuteNonQuery()
-                    komutx.Parameters.Clear()
-                End While
-                Islem.Commit()
-                komut.Dispose()
-                reader.Close()
-                baglanti.Close()
-                baglanti.Dispose()
-                baglanti1.Close()
-                baglanti1.Dispose()
-            End Using
-        End Using
+            ' Each insert commits on its own. If a row fails, the rows written before it stay in
+            ' the target ledger.
+            k = komutx.ExecuteNonQuery()
+            komutx.Parameters.Clear()
+        End While
+        komut.Dispose()
+        reader.Close()
+        baglanti.Close()
+        baglanti.Dispose()
+        baglanti1.Close()
+        baglanti1.Dispose()
 
         MsgBox("İşlem Tamamlanmıştır", MsgBoxStyle.Information)
         Me.Close()

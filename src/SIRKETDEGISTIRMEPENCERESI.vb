@@ -6,26 +6,26 @@ Public Class SIRKETDEGISTIRMEPENCERESI
             If SQLConnection10.State = ConnectionState.Closed Then
                 SQLConnection10.Open()
             End If
-
-            If MaskEdBox1.Text = "" Then
-                MsgBox("Şirket Kodu Boş Geçilemez!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü")
-                Exit Sub
-            End If
-
-            If Text2.Text = "" Then
-                MsgBox("Şirket Kısa Adı Boş Geçilemez!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü")
-                Exit Sub
-            End If
-
-
-
-            ' Nothing is written unless the user answers Yes; answering No leaves the form open with
-            ' its edits.
-            If MsgBox(MaskEdBox1.Text & " Nolu Şirket Bilgileri Değiştirilecek Emin Misiniz?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "BRIRETEC") = MsgBoxResult.Yes Then
-                SIRKETACILISBILGI()
-
-            End If
         End Using
+
+        If MaskEdBox1.Text = "" Then
+            MsgBox("Şirket Kodu Boş Geçilemez!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü")
+            Exit Sub
+        End If
+
+        If Text2.Text = "" Then
+            MsgBox("Şirket Kısa Adı Boş Geçilemez!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü")
+            Exit Sub
+        End If
+
+
+
+        ' Nothing is written unless the user answers Yes; answering No leaves the form open with
+        ' its edits.
+        If MsgBox(MaskEdBox1.Text & " Nolu Şirket Bilgileri Değiştirilecek Emin Misiniz?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "BRIRETEC") = MsgBoxResult.Yes Then
+            SIRKETACILISBILGI()
+
+        End If
 
     End Sub
     ''' <summary>
@@ -38,24 +38,23 @@ Public Class SIRKETDEGISTIRMEPENCERESI
         Dim KULANICISIRKETKOD As String = Trim(MaskEdBox1.Text)
 
 
-        Using SQLConnection1 As New SqlConnection(CONNECTION)
-            If SQLConnection1.State = ConnectionState.Closed Then
-                SQLConnection1.Open()
-            End If
-            Dim cmd As SqlCommand
-            cmd = SQLConnection1.CreateCommand()
-            cmd.Connection = SQLConnection1
-            cmd.CommandText = "update [dbo].[Sirketler] SET SirketAdi=@SirketAdi where SirketKod=@SirketKod  "
+        Dim SQLConnection1 As New SqlConnection(CONNECTION)
+        If SQLConnection1.State = ConnectionState.Closed Then
+            SQLConnection1.Open()
+        End If
+        Dim cmd As SqlCommand
+        cmd = SQLConnection1.CreateCommand()
+        cmd.Connection = SQLConnection1
+        cmd.CommandText = "update [dbo].[Sirketler] SET SirketAdi=@SirketAdi where SirketKod=@SirketKod  "
 
-            ' Both values are trimmed, so surrounding spaces never reach the database.
-            cmd.Parameters.AddWithValue("@SirketKod", KULANICISIRKETKOD)
-            cmd.Parameters.AddWithValue("@SirketAdi", Trim(Text2.Text))
+        ' Both values are trimmed, so surrounding spaces never reach the database.
+        cmd.Parameters.AddWithValue("@SirketKod", KULANICISIRKETKOD)
+        cmd.Parameters.AddWithValue("@SirketAdi", Trim(Text2.Text))
 
-            Dim execute As Integer
-            execute = cmd.ExecuteNonQuery
-            cmd.Parameters.Clear()
-            SQLConnection1.Close()
-        End Using
+        Dim execute As Integer
+        execute = cmd.ExecuteNonQuery
+        cmd.Parameters.Clear()
+        SQLConnection1.Close()
 
         MsgBox("ŞirketBilgileri Değiştirilmiştir..!", MsgBoxStyle.Critical, "BRIRETEC")
         Me.Close()

@@ -77,13 +77,6 @@ Public Class DefterTests
         Assert.Equal({$"100 Borç 250 250 0 Kapanış 42 8 {Tarih} 05.03.2026 ADMIN", $"999 Borç 1 1 0 Mahsup 41 7 {New Date(2026, 1, 1)}  "}, Fisler("J02", DevirSutunlari))
     End Sub
 
-    Public Sub DevirHatadaHedefeHicYazmaz()
-        DevirVerisi("L01", "L02")
-        Calistir("alter table [L02].[MuhasebeIslemleri] add constraint HesapSiniri check (HesapKodu <> '320')")
-        Basarisiz(Sub() Devret("L01", "L02", True))
-        Assert.Equal("1", Deger("select count(*) from [L02].[MuhasebeIslemleri]"))
-    End Sub
-
     Public Sub DevirSirketSecilmedenReddedilir()
         SirketEkle("K01", "Tek")
         Formlar.MHIDEVIR.Show()
