@@ -11,6 +11,9 @@ Module Module1
 
     Sub Main()
         AyarlariOku()
+        ' A failing statement stops its job (a transaction rolls back what the job had done) and is shown, while the
+        ' program goes on.
+        AddHandler Application.ThreadException, Sub(sender, e) MsgBox(e.Exception.Message, MsgBoxStyle.Critical)
         Application.Run(ANAPENCERE)
     End Sub
 

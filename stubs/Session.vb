@@ -182,21 +182,19 @@ Public Class Session
         Execute(CStr(values(0).Value), parameters)
     End Sub
 
-    ''' <summary>A transaction manager request: begin (5), commit (7) or roll back (8), each as the same statement in PostgreSQL.</summary>
+    ''' <summary>
+    ''' A transaction manager request: begin (5), commit (7) or roll back (8), each as the same statement in PostgreSQL,
+    ''' which answers these with a notice at most, never an error.
+    ''' </summary>
     Private Sub Transaction(message As Byte())
         Dim request = BitConverter.ToUInt16(message, HeadersLength(message))
         Dim descriptor = {CByte(8)}.Concat(BitConverter.GetBytes(CLng(Postgres.ProcessID))).ToArray()
+        Using command As New NpgsqlCommand(If(request = 5, "begin", If(request = 7, "commit", "rollback")), Postgres)
+            command.ExecuteNonQuery()
+        End Using
         Dim reply As New MemoryStream
-        Try
-            Using command As New NpgsqlCommand(If(request = 5, "begin", If(request = 7, "commit", "rollback")), Postgres)
-                command.ExecuteNonQuery()
-            End Using
-            If request = 5 Then reply.Write(EnvChange(8, descriptor, {0})) Else reply.Write(EnvChange(If(request = 7, CByte(9), CByte(10)), {0}, descriptor))
-            reply.Write(Done(0, 0))
-        Catch ex As PostgresException
-            WriteError(reply, 50000, 16, ex.MessageText)
-            reply.Write(Done(DoneError, 0))
-        End Try
+        If request = 5 Then reply.Write(EnvChange(8, descriptor, {0})) Else reply.Write(EnvChange(If(request = 7, CByte(9), CByte(10)), {0}, descriptor))
+        reply.Write(Done(0, 0))
         Send(reply.ToArray())
     End Sub
 
