@@ -8,7 +8,6 @@ Public Class CEKSENETNODUZENLEME
         '''Kaynak Şirketler combosunu dolduruyor
         Dim cmdsirketadi As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", conn)
         Dim drsirketadi As SqlDataReader
-        Dim adres As String = ""
         drsirketadi = cmdsirketadi.ExecuteReader
         While drsirketadi.Read
             Combo1.Items.Add(drsirketadi("SirketKod").ToString + " - " + drsirketadi("SirketAdi").ToString)
@@ -67,8 +66,7 @@ Public Class CEKSENETNODUZENLEME
                             Dim del = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2, Islem)
                             del.Parameters.AddWithValue("@EvrakNo", yenievrakno)
                             del.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
-                            Dim effects As Integer
-                            effects = del.ExecuteNonQuery()
+                            del.ExecuteNonQuery()
                             del.Parameters.Clear()
                             del.Dispose()
 
@@ -84,8 +82,7 @@ Public Class CEKSENETNODUZENLEME
                             Dim del1 = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2, Islem)
                             del1.Parameters.AddWithValue("@EvrakNo", yenievrakno)
                             del1.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
-                            Dim effects As Integer
-                            effects = del1.ExecuteNonQuery()
+                            del1.ExecuteNonQuery()
                             del1.Parameters.Clear()
                             del1.Dispose()
 

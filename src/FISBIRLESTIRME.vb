@@ -10,7 +10,6 @@ Public Class FISBIRLESTIRME
         Dim CMD As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", CONN)
 
         Dim drr As SqlDataReader = CMD.ExecuteReader
-        Dim HesapAdı As String = ""
         While drr.Read
             Combo1.Items.Add(drr.Item("SirketKod").ToString & " - " & drr.Item("SirketAdi").ToString)
         End While

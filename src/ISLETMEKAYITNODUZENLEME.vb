@@ -6,7 +6,6 @@ Public Class ISLETMEKAYITNODUZENLEME
         If Baglanti.State = ConnectionState.Closed Then Baglanti.Open()
         Dim komut As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", Baglanti)
         Dim Okuyucu As SqlDataReader = komut.ExecuteReader
-        Dim Eleman As String = ""
         While Okuyucu.Read()
             Combo1.Items.Add(Okuyucu("SirketKod").ToString() + " - " + Okuyucu("SirketAdi").ToString())
         End While
@@ -60,7 +59,6 @@ Public Class ISLETMEKAYITNODUZENLEME
                 Dim sayac_evrakno As Double = Text5.Text
 
                 Dim evraknoilk As Double
-                Dim evrakno As String = ""
                 Dim sayac As Double = 0
                 While Reader1.Read
                     If sayac = 0 Then
@@ -68,7 +66,7 @@ Public Class ISLETMEKAYITNODUZENLEME
                         Dim Guncelle As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Command, Islem)
                         Guncelle.Parameters.AddWithValue("@EvrakNo", sayac_evrakno)
                         Guncelle.Parameters.AddWithValue("@Row_ID", Trim(Reader1("Row_ID").ToString()))
-                        Dim GuncellemeSonuc As Integer = Guncelle.ExecuteNonQuery()
+                        Guncelle.ExecuteNonQuery()
                         Guncelle.Parameters.Clear()
                         Guncelle.Dispose()
                     Else
@@ -84,7 +82,7 @@ Public Class ISLETMEKAYITNODUZENLEME
                         Dim Guncelle2 As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Command, Islem)
                         Guncelle2.Parameters.AddWithValue("@EvrakNo", sayac_evrakno)
                         Guncelle2.Parameters.AddWithValue("@Row_ID", Trim(Reader1("Row_ID").ToString()))
-                        Dim GuncellemeSonuc2 As Integer = Guncelle2.ExecuteNonQuery()
+                        Guncelle2.ExecuteNonQuery()
                         Guncelle2.Parameters.Clear()
                         Guncelle2.Dispose()
                     End If

@@ -6,7 +6,6 @@ Public Class KULLANICIDEVIR
         If BAGLANTI.State = ConnectionState.Closed Then BAGLANTI.Open()
         Dim kmt As New SqlCommand("Select KullaniciKodu  from [dbo].[Kullanicilar]", BAGLANTI)
         Dim oku As SqlDataReader = kmt.ExecuteReader
-        Dim f As String = ""
         While oku.Read
             Combo1.Items.Add(oku("KullaniciKodu").ToString)
             Combo2.Items.Add(oku("KullaniciKodu").ToString)

@@ -11,7 +11,6 @@ Public Class MHIDEVIR
         End If
         Dim komut As New SqlClient.SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", baglanti)
         Dim reader As SqlClient.SqlDataReader = komut.ExecuteReader()
-        Dim act As String = ""
         While reader.Read()
             Combo3.Items.Add(reader("SirketKod").ToString & " - " & reader("SirketAdi").ToString)
             Combo2.Items.Add(reader("SirketKod").ToString & " - " & reader("SirketAdi").ToString)
@@ -32,7 +31,6 @@ Public Class MHIDEVIR
             MsgBox("Lütfen İlgili Şirket Seçiniz!", MsgBoxStyle.Critical, "Şirket Adı Kontrolü")
             Exit Sub
         End If
-        Dim k As Integer
         ' The first three characters of the "code - name" entry are the company code and are used
         ' as the schema name. Any "]" is doubled so the code stays inside the bracket quoting.
         Dim vt1 As String = Microsoft.VisualBasic.Left(Combo3.Text, 3).Replace("]", "]]")
@@ -79,7 +77,6 @@ Public Class MHIDEVIR
         FisNo = FisNo + 1
         Dim MaddeNo As Double = ClassFunction.Tablodanbak("SELECT ISNULL(MAX(MaddeNo), 0) AS SonMaddeNo FROM [" & vt2 & "].[MuhasebeIslemleri]")
         MaddeNo = MaddeNo + 1
-        Dim sEvrakTipi As String
 
         While reader.Read()
             ' The value goes through its string form, so the conversion to Double follows the
@@ -88,7 +85,6 @@ Public Class MHIDEVIR
             Dim borcpara As Double = 0
             Dim alacakpara As Double = 0
             Dim mon As String = ""
-            sEvrakTipi = ""
             ' The query excludes zero, so anything not positive here is a credit balance.
             If Bakiye > 0 Then
                 mon = "Borç"
@@ -175,7 +171,7 @@ Public Class MHIDEVIR
 
             ' Each insert commits on its own. If a row fails, the rows written before it stay in
             ' the target ledger.
-            k = komutx.ExecuteNonQuery()
+            komutx.ExecuteNonQuery()
             komutx.Parameters.Clear()
         End While
         komut.Dispose()

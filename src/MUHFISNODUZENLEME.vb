@@ -12,7 +12,6 @@ Public Class MUHFISNODUZENLEME
 
         Dim cmd_clear As SqlCommand = New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", KONT)
         Dim dataReader As SqlDataReader = cmd_clear.ExecuteReader()
-        Dim sonuc As String = ""
         While dataReader.Read = True
             Combo1.Items.Add(dataReader("SirketKod").ToString + " - " + dataReader("SirketAdi").ToString)
         End While
@@ -87,14 +86,13 @@ Public Class MUHFISNODUZENLEME
                         If sayi1 = 0 Then
                             YeniFisNo = Trim(dataReader("FisNo").ToString)
                             ARATUT = Trim(dataReader("FisTipi").ToString)
-                            Dim sayi2 As Integer
                             ' Updates use KONT2 because KONT stays busy with the open reader until the
                             ' loop ends.
                             Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
                             cmd12.CommandTimeout = 100000000
                             cmd12.Parameters.AddWithValue("@FisNo", sayac)
                             cmd12.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
-                            sayi2 = cmd12.ExecuteNonQuery()
+                            cmd12.ExecuteNonQuery()
                             cmd12.Parameters.Clear()
                             cmd12.Dispose()
 
@@ -111,11 +109,10 @@ Public Class MUHFISNODUZENLEME
 
                             ARATUT = Trim(dataReader("FisTipi").ToString)
                             YeniFisNo = Trim(dataReader("FisNo").ToString)
-                            Dim sayi2 As Integer
                             Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
                             cmd12.Parameters.AddWithValue("@FisNo", sayac)
                             cmd12.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
-                            sayi2 = cmd12.ExecuteNonQuery()
+                            cmd12.ExecuteNonQuery()
                             cmd12.Parameters.Clear()
                             cmd12.Dispose()
                         End If
@@ -165,12 +162,11 @@ Public Class MUHFISNODUZENLEME
                     Dim sayac As Double = 1
 
                     While dataReader.Read = True
-                        Dim sayi2 As Integer
                         Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Tarih=@Tarih " & FISTIPI, KONT2, Islem)
                         cmd12.Parameters.AddWithValue("@FisNo", sayac)
                         cmd12.Parameters.AddWithValue("@FisTipi", Combo2.Text)
                         cmd12.Parameters.AddWithValue("@Tarih", CDate(dataReader("Tarih").ToString))
-                        sayi2 = cmd12.ExecuteNonQuery()
+                        cmd12.ExecuteNonQuery()
                         cmd12.Parameters.Clear()
                         cmd12.Dispose()
                         sayac += 1

@@ -51,8 +51,7 @@ Public Class SIRKETDEGISTIRMEPENCERESI
         cmd.Parameters.AddWithValue("@SirketKod", KULANICISIRKETKOD)
         cmd.Parameters.AddWithValue("@SirketAdi", Trim(Text2.Text))
 
-        Dim execute As Integer
-        execute = cmd.ExecuteNonQuery
+        cmd.ExecuteNonQuery()
         cmd.Parameters.Clear()
         SQLConnection1.Close()
 

@@ -24,9 +24,6 @@ Public Class SIRKETEKLEMEPENCERESI
                 End If
                 Dim Kmt2 As New SqlCommand("SELECT NAME FROM sysusers", Con2)
                 Dim Okuma2 As SqlDataReader = Kmt2.ExecuteReader
-                If Trim(Okuma.Item("Name").ToString) = "ARAS" Then
-                    Dim Bos As String = ""
-                End If
                 Do While Okuma2.Read
                     If Trim(Okuma2.Item("Name").ToString) = Trim(MaskEdBox1.Text) Then
                         MsgBox("Şirket Kodu Daha Önce Kullanılmıştır!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü")

@@ -12,7 +12,6 @@ Public Class SIRKETTANIM
         If cntsqlA.State = ConnectionState.Closed Then cntsqlA.Open()
         CommandA = New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", cntsqlA)
         DataReaderA = CommandA.ExecuteReader()
-        Dim strSONUCA As String = ""
 
         While DataReaderA.Read()
             Me.Combo1.Items.Add(DataReaderA("SirketKod").ToString() & " - " & DataReaderA("SirketAdi").ToString())

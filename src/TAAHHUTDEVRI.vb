@@ -11,12 +11,10 @@ Public Class TAAHHUTDEVRI
         Dim msConnection5 As New SqlConnection(CONNECTION)
         Dim myCommand5 As SqlCommand
         Dim myReader5 As SqlDataReader
-        Dim alinandeger5 As String
         ' The connection was just created, so this open always runs.
         If msConnection5.State = ConnectionState.Closed Then msConnection5.Open()
         myCommand5 = New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", msConnection5)
         myReader5 = myCommand5.ExecuteReader
-        alinandeger5 = ""
         Do While myReader5.Read
             ' Item text starts with SirketKod, and the transfer takes its first three characters
             ' as the schema name, so "ABC - Name" selects schema [ABC]; codes are assumed to be
