@@ -31,7 +31,7 @@ Public Class CEKSENETNODUZENLEME
             ' used as the schema name, so this relies on three-character codes. Doubling "]" keeps
             ' the name inside the brackets.
             kaynakverisirketadi = Microsoft.VisualBasic.Left(Combo1.Text, 3).Replace("]", "]]")
-            Dim sgl As String = ""
+            Dim Sorgu As String = ""
             Dim table As String = ""
 
             If Combo3.Text = "Alınan Çekler" Then table = "AlinanCekler"
@@ -42,7 +42,7 @@ Public Class CEKSENETNODUZENLEME
 
             ' Ordering by EvrakNo puts rows that share a number next to each other, so a single
             ' pass can group them. For example, old numbers 5, 5, 9, 12 become 1, 1, 2, 3.
-            sgl = "select * from [" & kaynakverisirketadi & "].[" & table & "] ORDER BY EvrakNo"
+            Sorgu = "select * from [" & kaynakverisirketadi & "].[" & table & "] ORDER BY EvrakNo"
 
             Using conn As New SqlConnection(CONNECTION)
                 If conn.State = ConnectionState.Closed Then conn.Open()
@@ -51,7 +51,7 @@ Public Class CEKSENETNODUZENLEME
                 Using conn2 As New SqlConnection(CONNECTION)
                     If conn2.State = ConnectionState.Closed Then conn2.Open()
                     Dim Islem As SqlTransaction = conn2.BeginTransaction()
-                    Dim cmd As New SqlCommand(sgl, conn)
+                    Dim cmd As New SqlCommand(Sorgu, conn)
                     Dim dr As SqlDataReader
                     dr = cmd.ExecuteReader
                     Dim yenievrakno As Double = 1
@@ -63,12 +63,12 @@ Public Class CEKSENETNODUZENLEME
                             ' The trimmed text converts implicitly to Double, so a non-numeric EvrakNo
                             ' raises an exception here.
                             EvrakNo = Trim(dr("EvrakNo").ToString)
-                            Dim del = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2, Islem)
-                            del.Parameters.AddWithValue("@EvrakNo", yenievrakno)
-                            del.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
-                            del.ExecuteNonQuery()
-                            del.Parameters.Clear()
-                            del.Dispose()
+                            Dim Guncelle = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2, Islem)
+                            Guncelle.Parameters.AddWithValue("@EvrakNo", yenievrakno)
+                            Guncelle.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
+                            Guncelle.ExecuteNonQuery()
+                            Guncelle.Parameters.Clear()
+                            Guncelle.Dispose()
 
                         Else
                             ' A new number starts only when the old value differs from the previous row's,
@@ -79,12 +79,12 @@ Public Class CEKSENETNODUZENLEME
 
                             EvrakNo = Trim(dr("EvrakNo").ToString)
 
-                            Dim del1 = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2, Islem)
-                            del1.Parameters.AddWithValue("@EvrakNo", yenievrakno)
-                            del1.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
-                            del1.ExecuteNonQuery()
-                            del1.Parameters.Clear()
-                            del1.Dispose()
+                            Dim Guncelle2 = New SqlCommand("UPDATE [" & kaynakverisirketadi & "].[" & table & "] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", conn2, Islem)
+                            Guncelle2.Parameters.AddWithValue("@EvrakNo", yenievrakno)
+                            Guncelle2.Parameters.AddWithValue("@Row_ID", Trim(dr("Row_ID").ToString))
+                            Guncelle2.ExecuteNonQuery()
+                            Guncelle2.Parameters.Clear()
+                            Guncelle2.Dispose()
 
                         End If
                         sayac = sayac + 1

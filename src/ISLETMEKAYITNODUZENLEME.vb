@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Public Class ISLETMEKAYITNODUZENLEME
 
-    Private Sub MUHFISNODUZENLEME_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ISLETMEKAYITNODUZENLEME_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim Baglanti As New SqlConnection(CONNECTION)
         If Baglanti.State = ConnectionState.Closed Then Baglanti.Open()
         Dim komut As New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", Baglanti)
@@ -32,7 +32,7 @@ Public Class ISLETMEKAYITNODUZENLEME
 
         ' The schema name is the first three characters of the list entry. Doubling ] keeps it
         ' inside the brackets.
-        Dim Sirket As Object = Replace(Microsoft.VisualBasic.Left(Combo1.Text, 3), "]", "]]")
+        Dim Sirket As String = Replace(Microsoft.VisualBasic.Left(Combo1.Text, 3), "]", "]]")
 
         Dim Tarih1 As Date = MaskEdBox1.Text
         Dim Tarih2 As Date = MaskEdBox2.Text
@@ -47,23 +47,23 @@ Public Class ISLETMEKAYITNODUZENLEME
 
             ' A second connection is needed because Reader1 keeps Baglanti1 busy until it is closed,
             ' and SqlClient refuses another command on a connection with an open reader.
-            Using Command As New SqlConnection(CONNECTION)
-                If Command.State = ConnectionState.Closed Then Command.Open()
-                Dim Islem As SqlTransaction = Command.BeginTransaction()
-                Dim Database1 As New SqlCommand(Sorgu, Baglanti1)
-                Database1.Parameters.AddWithValue("@IslemTipi", OzelCombobox1.Text)
-                Database1.Parameters.AddWithValue("@Tarih1", Tarih1)
-                Database1.Parameters.AddWithValue("@Tarih2", Tarih2)
-                Dim Reader1 As SqlDataReader = Database1.ExecuteReader
+            Using Baglanti2 As New SqlConnection(CONNECTION)
+                If Baglanti2.State = ConnectionState.Closed Then Baglanti2.Open()
+                Dim Islem As SqlTransaction = Baglanti2.BeginTransaction()
+                Dim Komut1 As New SqlCommand(Sorgu, Baglanti1)
+                Komut1.Parameters.AddWithValue("@IslemTipi", OzelCombobox1.Text)
+                Komut1.Parameters.AddWithValue("@Tarih1", Tarih1)
+                Komut1.Parameters.AddWithValue("@Tarih2", Tarih2)
+                Dim Reader1 As SqlDataReader = Komut1.ExecuteReader
 
                 Dim sayac_evrakno As Double = Text5.Text
 
-                Dim evraknoilk As Double
+                Dim OncekiEvrakNo As Double
                 Dim sayac As Double = 0
                 While Reader1.Read
                     If sayac = 0 Then
-                        evraknoilk = Trim(Reader1("EvrakNo").ToString())
-                        Dim Guncelle As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Command, Islem)
+                        OncekiEvrakNo = Trim(Reader1("EvrakNo").ToString())
+                        Dim Guncelle As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Baglanti2, Islem)
                         Guncelle.Parameters.AddWithValue("@EvrakNo", sayac_evrakno)
                         Guncelle.Parameters.AddWithValue("@Row_ID", Trim(Reader1("Row_ID").ToString()))
                         Guncelle.ExecuteNonQuery()
@@ -72,14 +72,14 @@ Public Class ISLETMEKAYITNODUZENLEME
                     Else
                         ' The number advances only when the original EvrakNo differs from the previous
                         ' row's. For example, start 100 with old numbers 7, 7, 9 gives 100, 100, 101.
-                        If evraknoilk <> Trim(Reader1("EvrakNo").ToString()) Then
+                        If OncekiEvrakNo <> Trim(Reader1("EvrakNo").ToString()) Then
                             sayac_evrakno += 1
                         End If
                         ' Holds the pre-update value read from the reader, so later comparisons use the
                         ' old numbering, not the new one.
-                        evraknoilk = Trim(Reader1("EvrakNo").ToString())
+                        OncekiEvrakNo = Trim(Reader1("EvrakNo").ToString())
 
-                        Dim Guncelle2 As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Command, Islem)
+                        Dim Guncelle2 As New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIsletme] set EvrakNo=@EvrakNo where Row_ID=@Row_ID ", Baglanti2, Islem)
                         Guncelle2.Parameters.AddWithValue("@EvrakNo", sayac_evrakno)
                         Guncelle2.Parameters.AddWithValue("@Row_ID", Trim(Reader1("Row_ID").ToString()))
                         Guncelle2.ExecuteNonQuery()
@@ -89,12 +89,12 @@ Public Class ISLETMEKAYITNODUZENLEME
                     sayac += 1
                 End While
                 Islem.Commit()
-                Database1.Dispose()
+                Komut1.Dispose()
                 Reader1.Close()
                 Baglanti1.Close()
                 Baglanti1.Dispose()
-                Command.Close()
-                Command.Dispose()
+                Baglanti2.Close()
+                Baglanti2.Dispose()
             End Using
         End Using
         MsgBox("İşlem Tamamlanmıştır", MsgBoxStyle.Information)

@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Public Class KULLANICIDEVIR
 
-    Private Sub KULLANICIAYARLARITRANSFERI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub KULLANICIDEVIR_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim BAGLANTI As New SqlClient.SqlConnection(CONNECTION)
         If BAGLANTI.State = ConnectionState.Closed Then BAGLANTI.Open()
         Dim kmt As New SqlCommand("Select KullaniciKodu  from [dbo].[Kullanicilar]", BAGLANTI)
@@ -39,14 +39,14 @@ Public Class KULLANICIDEVIR
             Call ClassFunction.TablodaInsertDeleteUpdate("update [dbo].[ProjeAltGorev] set Kullanan2='" & Replace(Trim(Combo2.Text), "'", "''") & "' where Kullanan2='" & Replace(Trim(Combo1.Text), "'", "''") & "'  ")
             Dim kmt As New SqlCommand("Select SirketKod  from [" & DATABASENAME & "].[dbo].[Sirketler]", BAGLANTI2)
             Dim oku As SqlDataReader = kmt.ExecuteReader
-            Dim f As String = ""
+            Dim SirketKod As String = ""
             While oku.Read
-                f = oku("SirketKod").ToString
+                SirketKod = oku("SirketKod").ToString
                 Try
                     ' The company code names a database, so any ] is doubled for bracket quoting.
                     ' Any failure for one company is swallowed and the loop moves on to the next.
-                    Call ClassFunction.TablodaInsertDeleteUpdate("update [" & Replace(f, "]", "]]") & "].[ProjeGorevler] set Kullanan='" & Replace(Trim(Combo2.Text), "'", "''") & "' where Kullanan='" & Replace(Trim(Combo1.Text), "'", "''") & "'  ")
-                    Call ClassFunction.TablodaInsertDeleteUpdate("update [" & Replace(f, "]", "]]") & "].[ProjeGorevler] set Kullanan2='" & Replace(Trim(Combo2.Text), "'", "''") & "' where Kullanan2='" & Replace(Trim(Combo1.Text), "'", "''") & "'  ")
+                    Call ClassFunction.TablodaInsertDeleteUpdate("update [" & Replace(SirketKod, "]", "]]") & "].[ProjeGorevler] set Kullanan='" & Replace(Trim(Combo2.Text), "'", "''") & "' where Kullanan='" & Replace(Trim(Combo1.Text), "'", "''") & "'  ")
+                    Call ClassFunction.TablodaInsertDeleteUpdate("update [" & Replace(SirketKod, "]", "]]") & "].[ProjeGorevler] set Kullanan2='" & Replace(Trim(Combo2.Text), "'", "''") & "' where Kullanan2='" & Replace(Trim(Combo1.Text), "'", "''") & "'  ")
                 Catch ex As Exception
                 End Try
 

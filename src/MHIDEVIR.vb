@@ -35,20 +35,20 @@ Public Class MHIDEVIR
         ' as the schema name. Any "]" is doubled so the code stays inside the bracket quoting.
         Dim vt1 As String = Microsoft.VisualBasic.Left(Combo3.Text, 3).Replace("]", "]]")
         Dim vt2 As String = Microsoft.VisualBasic.Left(Combo2.Text, 3).Replace("]", "]]")
-        Dim action As String = ""
+        Dim Sorgu As String = ""
         ' The opening balance leaves out rows whose FisTipi is 'Kapanış', so an earlier closing
         ' entry does not cancel the balance being carried. The closing query counts every row.
         If RadioButton1.Checked = True Then
             ' The balance is debit total minus credit total, and only accounts with a nonzero
             ' result are returned. Example: Borç 1000 and Alacak 1250 give -250.
-            action = "SELECT HesapKodu, HesapAdi,(SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Borç' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu and [" & vt1 & "].[MuhasebeIslemleri].FisTipi<>'Kapanış') - (SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Alacak' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu and [" & vt1 & "].[MuhasebeIslemleri].FisTipi<>'Kapanış') AS Bakiye " & _
+            Sorgu = "SELECT HesapKodu, HesapAdi,(SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Borç' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu and [" & vt1 & "].[MuhasebeIslemleri].FisTipi<>'Kapanış') - (SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Alacak' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu and [" & vt1 & "].[MuhasebeIslemleri].FisTipi<>'Kapanış') AS Bakiye " & _
 " FROM [" & vt1 & "].[MuhasebeHesapKartlari] D " & _
 " WHERE (SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Borç' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu and [" & vt1 & "].[MuhasebeIslemleri].FisTipi<>'Kapanış') - (SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Alacak' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu and [" & vt1 & "].[MuhasebeIslemleri].FisTipi<>'Kapanış')<>0 " & _
 " GROUP BY  HesapKodu, HesapAdi,HesapKodu, HesapAdi"
 
 
         Else
-            action = "SELECT HesapKodu, HesapAdi,(SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Borç' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu) - (SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Alacak' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu) AS Bakiye " & _
+            Sorgu = "SELECT HesapKodu, HesapAdi,(SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Borç' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu) - (SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Alacak' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu) AS Bakiye " & _
 " FROM [" & vt1 & "].[MuhasebeHesapKartlari] D " & _
 " WHERE (SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Borç' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu) - (SELECT isnull(SUM(Tutar), 0) From [" & vt1 & "].[MuhasebeIslemleri] WHERE [" & vt1 & "].[MuhasebeIslemleri].IslemTuru = 'Alacak' AND [" & vt1 & "].[MuhasebeIslemleri].HesapKodu = D.HesapKodu)<>0 " & _
 " GROUP BY  HesapKodu, HesapAdi,HesapKodu, HesapAdi"
@@ -65,7 +65,7 @@ Public Class MHIDEVIR
             baglanti1.Open()
         End If
 
-        Dim komut As New SqlClient.SqlCommand(action, baglanti)
+        Dim komut As New SqlClient.SqlCommand(Sorgu, baglanti)
         ' The timeout is in seconds, so this leaves the query practically unbounded.
         komut.CommandTimeout = 1000000
         Dim reader As SqlClient.SqlDataReader = komut.ExecuteReader()
@@ -84,13 +84,13 @@ Public Class MHIDEVIR
             Bakiye = reader("Bakiye").ToString
             Dim borcpara As Double = 0
             Dim alacakpara As Double = 0
-            Dim mon As String = ""
+            Dim IslemTuru As String = ""
             ' The query excludes zero, so anything not positive here is a credit balance.
             If Bakiye > 0 Then
-                mon = "Borç"
+                IslemTuru = "Borç"
                 borcpara = Math.Abs(Bakiye)
             Else
-                mon = "Alacak"
+                IslemTuru = "Alacak"
                 alacakpara = Math.Abs(Bakiye)
             End If
             ' Tutar is always stored positive, and the direction is carried by IslemTuru and the
@@ -142,12 +142,12 @@ Public Class MHIDEVIR
                 komutx.Parameters.AddWithValue("@FisTipi", "Kapanış")
             End If
             If RadioButton1.Checked = True Then
-                komutx.Parameters.AddWithValue("@IslemTuru", mon)
+                komutx.Parameters.AddWithValue("@IslemTuru", IslemTuru)
             Else
-                If mon = "Borç" Then
+                If IslemTuru = "Borç" Then
                     komutx.Parameters.AddWithValue("@IslemTuru", "Alacak")
                 End If
-                If mon = "Alacak" Then
+                If IslemTuru = "Alacak" Then
                     komutx.Parameters.AddWithValue("@IslemTuru", "Borç")
                 End If
             End If

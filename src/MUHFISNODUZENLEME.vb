@@ -10,8 +10,8 @@ Public Class MUHFISNODUZENLEME
 
         Combo3.Text = "Her Fişe Yeni Fiş Numarası"
 
-        Dim cmd_clear As SqlCommand = New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", KONT)
-        Dim dataReader As SqlDataReader = cmd_clear.ExecuteReader()
+        Dim cmd As SqlCommand = New SqlCommand("Select SirketKod,SirketAdi  from [dbo].[Sirketler]", KONT)
+        Dim dataReader As SqlDataReader = cmd.ExecuteReader()
         While dataReader.Read = True
             Combo1.Items.Add(dataReader("SirketKod").ToString + " - " + dataReader("SirketAdi").ToString)
         End While
@@ -54,7 +54,7 @@ Public Class MUHFISNODUZENLEME
         ' The renumbering query orders by Tarih then Kod3, so this runs first, and for both
         ' methods.
         ClassFunction.TablodaInsertDeleteUpdate("update [" & Microsoft.VisualBasic.Left(Combo1.Text, 3) & "].MuhasebeIslemleri set Kod3='5' where FisTipi='Kapanış'")
-        Dim YeniFisNo As Double
+        Dim OncekiFisNo As Double
 
         If Combo3.Text = "Her Fişe Yeni Fiş Numarası" Then
             ' The ordering keeps rows of one voucher next to each other. The counter grows only
@@ -78,43 +78,43 @@ Public Class MUHFISNODUZENLEME
 
                     Dim sayac As Double = CDbl(Text5.Text)
 
-                    Dim ARATUT As String = ""
+                    Dim OncekiFisTipi As String = ""
                     Dim sayi1 As Double = 0
 
                     While dataReader.Read = True
 
                         If sayi1 = 0 Then
-                            YeniFisNo = Trim(dataReader("FisNo").ToString)
-                            ARATUT = Trim(dataReader("FisTipi").ToString)
+                            OncekiFisNo = Trim(dataReader("FisNo").ToString)
+                            OncekiFisTipi = Trim(dataReader("FisTipi").ToString)
                             ' Updates use KONT2 because KONT stays busy with the open reader until the
                             ' loop ends.
-                            Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
-                            cmd12.CommandTimeout = 100000000
-                            cmd12.Parameters.AddWithValue("@FisNo", sayac)
-                            cmd12.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
-                            cmd12.ExecuteNonQuery()
-                            cmd12.Parameters.Clear()
-                            cmd12.Dispose()
+                            Dim Guncelle As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
+                            Guncelle.CommandTimeout = 100000000
+                            Guncelle.Parameters.AddWithValue("@FisNo", sayac)
+                            Guncelle.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
+                            Guncelle.ExecuteNonQuery()
+                            Guncelle.Parameters.Clear()
+                            Guncelle.Dispose()
 
                         Else
 
 
-                            If ARATUT <> Trim(dataReader("FisTipi").ToString) Then
+                            If OncekiFisTipi <> Trim(dataReader("FisTipi").ToString) Then
                                 sayac += 1
                             Else
-                                If YeniFisNo <> Trim(dataReader("FisNo").ToString) Then
+                                If OncekiFisNo <> Trim(dataReader("FisNo").ToString) Then
                                     sayac += 1
                                 End If
                             End If
 
-                            ARATUT = Trim(dataReader("FisTipi").ToString)
-                            YeniFisNo = Trim(dataReader("FisNo").ToString)
-                            Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
-                            cmd12.Parameters.AddWithValue("@FisNo", sayac)
-                            cmd12.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
-                            cmd12.ExecuteNonQuery()
-                            cmd12.Parameters.Clear()
-                            cmd12.Dispose()
+                            OncekiFisTipi = Trim(dataReader("FisTipi").ToString)
+                            OncekiFisNo = Trim(dataReader("FisNo").ToString)
+                            Dim Guncelle As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
+                            Guncelle.Parameters.AddWithValue("@FisNo", sayac)
+                            Guncelle.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
+                            Guncelle.ExecuteNonQuery()
+                            Guncelle.Parameters.Clear()
+                            Guncelle.Dispose()
                         End If
 
 
@@ -162,13 +162,13 @@ Public Class MUHFISNODUZENLEME
                     Dim sayac As Double = 1
 
                     While dataReader.Read = True
-                        Dim cmd12 As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Tarih=@Tarih " & FISTIPI, KONT2, Islem)
-                        cmd12.Parameters.AddWithValue("@FisNo", sayac)
-                        cmd12.Parameters.AddWithValue("@FisTipi", Combo2.Text)
-                        cmd12.Parameters.AddWithValue("@Tarih", CDate(dataReader("Tarih").ToString))
-                        cmd12.ExecuteNonQuery()
-                        cmd12.Parameters.Clear()
-                        cmd12.Dispose()
+                        Dim Guncelle As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Tarih=@Tarih " & FISTIPI, KONT2, Islem)
+                        Guncelle.Parameters.AddWithValue("@FisNo", sayac)
+                        Guncelle.Parameters.AddWithValue("@FisTipi", Combo2.Text)
+                        Guncelle.Parameters.AddWithValue("@Tarih", CDate(dataReader("Tarih").ToString))
+                        Guncelle.ExecuteNonQuery()
+                        Guncelle.Parameters.Clear()
+                        Guncelle.Dispose()
                         sayac += 1
                     End While
 

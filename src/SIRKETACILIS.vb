@@ -12,11 +12,10 @@ Public Class SIRKETACILIS
 
 
     Public Sub Listele()
-        Dim baglanti As String = CONNECTION
-        Dim sqlCon As New SqlClient.SqlConnection(baglanti)
-        Dim kitaplar As New SqlClient.SqlDataAdapter("select SirketKod,SirketAdi from dbo.Sirketler", sqlCon)
+        Dim sqlCon As New SqlClient.SqlConnection(CONNECTION)
+        Dim Adaptor As New SqlClient.SqlDataAdapter("select SirketKod,SirketAdi from dbo.Sirketler", sqlCon)
         Dim myDataSet As New DataSet
-        kitaplar.Fill(myDataSet, "KodPenceresi")
+        Adaptor.Fill(myDataSet, "KodPenceresi")
         ' The grid builds its columns when the table is bound. Column indexes 0 and 1 follow the
         ' select order, SirketKod then SirketAdi.
         dataGridView1.DataSource = myDataSet.Tables("KodPenceresi")

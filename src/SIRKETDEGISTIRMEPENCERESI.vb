@@ -2,9 +2,9 @@ Imports System.Data.SqlClient
 Public Class SIRKETDEGISTIRMEPENCERESI
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Using SQLConnection10 As New SqlConnection(CONNECTIONMASTER)
-            If SQLConnection10.State = ConnectionState.Closed Then
-                SQLConnection10.Open()
+        Using MasterBaglanti As New SqlConnection(CONNECTIONMASTER)
+            If MasterBaglanti.State = ConnectionState.Closed Then
+                MasterBaglanti.Open()
             End If
         End Using
 
@@ -35,7 +35,7 @@ Public Class SIRKETDEGISTIRMEPENCERESI
     Private Sub SIRKETACILISBILGI()
 
 
-        Dim KULANICISIRKETKOD As String = Trim(MaskEdBox1.Text)
+        Dim SirketKod As String = Trim(MaskEdBox1.Text)
 
 
         Dim SQLConnection1 As New SqlConnection(CONNECTION)
@@ -48,7 +48,7 @@ Public Class SIRKETDEGISTIRMEPENCERESI
         cmd.CommandText = "update [dbo].[Sirketler] SET SirketAdi=@SirketAdi where SirketKod=@SirketKod  "
 
         ' Both values are trimmed, so surrounding spaces never reach the database.
-        cmd.Parameters.AddWithValue("@SirketKod", KULANICISIRKETKOD)
+        cmd.Parameters.AddWithValue("@SirketKod", SirketKod)
         cmd.Parameters.AddWithValue("@SirketAdi", Trim(Text2.Text))
 
         cmd.ExecuteNonQuery()

@@ -3,8 +3,8 @@ Imports System.Data.SqlClient
 Public Class SIRKETEKLEMEPENCERESI
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim Degersifat As String = TABLODANBAK("Select SirketKod from [dbo].Sirketler where SirketKod='" & Replace(MaskEdBox1.Text, "'", "''") & "'")
-        If Not Degersifat = Nothing Then
+        Dim KayitliKod As String = TABLODANBAK("Select SirketKod from [dbo].Sirketler where SirketKod='" & Replace(MaskEdBox1.Text, "'", "''") & "'")
+        If Not KayitliKod = Nothing Then
             MsgBox("Şirket Kodu Daha Önce Kullanılmıştır!", MsgBoxStyle.Critical, "Şirket Kodu Kontrolü")
             Exit Sub
         End If

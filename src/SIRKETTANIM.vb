@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Public Class SIRKETTANIM
 
-    Private Sub SIRKETSIFRESI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SIRKETTANIM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.DateTimePicker1.Text = "01.01.1900"
 
         Dim CommandA As SqlCommand
