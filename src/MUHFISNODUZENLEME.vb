@@ -43,7 +43,7 @@ Public Class MUHFISNODUZENLEME
 
         ' The first three characters of the "SirketKod - SirketAdi" entry serve as the schema
         ' name.
-        Dim Baslangic_ilk3 = Microsoft.VisualBasic.Left(Combo1.Text, 3)
+        Dim Sirket = Microsoft.VisualBasic.Left(Combo1.Text, 3)
 
         Dim TARIH1 As Date = CDate(MaskEdBox1.Text)
         Dim TARIH2 As Date = CDate(MaskEdBox2.Text)
@@ -60,7 +60,7 @@ Public Class MUHFISNODUZENLEME
             ' The ordering keeps rows of one voucher next to each other. The counter grows only
             ' when FisTipi or FisNo differs from the previous row. For example, FisNo 7, 7, 9 with
             ' start 1 become 1, 1, 2.
-            SORGU = "select * from [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] where Tarih>=" & TARIHFORMATI(TARIH1) & " and Tarih<=" & TARIHFORMATI(TARIH2) & " " & FISTIPI & " ORDER BY Tarih, Kod3,FisNo, Row_ID"
+            SORGU = "select * from [" & Sirket & "].[MuhasebeIslemleri] where Tarih>=" & TARIHFORMATI(TARIH1) & " and Tarih<=" & TARIHFORMATI(TARIH2) & " " & FISTIPI & " ORDER BY Tarih, Kod3,FisNo, Row_ID"
             Using KONT As SqlConnection = New SqlConnection(CONNECTION)
                 If KONT.State = ConnectionState.Closed Then
                     KONT.Open()
@@ -88,7 +88,7 @@ Public Class MUHFISNODUZENLEME
                             OncekiFisTipi = Trim(dataReader("FisTipi").ToString)
                             ' Updates use KONT2 because KONT stays busy with the open reader until the
                             ' loop ends.
-                            Dim Guncelle As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
+                            Dim Guncelle As SqlCommand = New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
                             Guncelle.CommandTimeout = 100000000
                             Guncelle.Parameters.AddWithValue("@FisNo", sayac)
                             Guncelle.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
@@ -109,7 +109,7 @@ Public Class MUHFISNODUZENLEME
 
                             OncekiFisTipi = Trim(dataReader("FisTipi").ToString)
                             OncekiFisNo = Trim(dataReader("FisNo").ToString)
-                            Dim Guncelle As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
+                            Dim Guncelle As SqlCommand = New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIslemleri] set FisNo=@FisNo where Row_ID=@Row_ID ", KONT2, Islem)
                             Guncelle.Parameters.AddWithValue("@FisNo", sayac)
                             Guncelle.Parameters.AddWithValue("@Row_ID", Trim(dataReader("Row_ID").ToString))
                             Guncelle.ExecuteNonQuery()
@@ -142,7 +142,7 @@ Public Class MUHFISNODUZENLEME
                 Combo2.Focus()
                 Exit Sub
             End If
-            SORGU = "select Tarih from [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] where Tarih>=" & TARIHFORMATI(TARIH1) & " and Tarih<=" & TARIHFORMATI(TARIH2) & " " & FISTIPI & " group by Tarih ORDER BY Tarih"
+            SORGU = "select Tarih from [" & Sirket & "].[MuhasebeIslemleri] where Tarih>=" & TARIHFORMATI(TARIH1) & " and Tarih<=" & TARIHFORMATI(TARIH2) & " " & FISTIPI & " group by Tarih ORDER BY Tarih"
             Using KONT As SqlConnection = New SqlConnection(CONNECTION)
                 If KONT.State = ConnectionState.Closed Then
                     KONT.Open()
@@ -162,7 +162,7 @@ Public Class MUHFISNODUZENLEME
                     Dim sayac As Double = 1
 
                     While dataReader.Read = True
-                        Dim Guncelle As SqlCommand = New SqlCommand("UPDATE [" & Baslangic_ilk3 & "].[MuhasebeIslemleri] set FisNo=@FisNo where Tarih=@Tarih " & FISTIPI, KONT2, Islem)
+                        Dim Guncelle As SqlCommand = New SqlCommand("UPDATE [" & Sirket & "].[MuhasebeIslemleri] set FisNo=@FisNo where Tarih=@Tarih " & FISTIPI, KONT2, Islem)
                         Guncelle.Parameters.AddWithValue("@FisNo", sayac)
                         Guncelle.Parameters.AddWithValue("@FisTipi", Combo2.Text)
                         Guncelle.Parameters.AddWithValue("@Tarih", CDate(dataReader("Tarih").ToString))
