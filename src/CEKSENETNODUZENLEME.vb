@@ -93,10 +93,6 @@ Public Class CEKSENETNODUZENLEME
                     Islem.Commit()
                     cmd.Dispose()
                     dr.Close()
-                    conn.Close()
-                    conn.Dispose()
-                    conn2.Close()
-                    conn2.Dispose()
                 End Using
             End Using
 

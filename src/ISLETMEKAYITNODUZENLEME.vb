@@ -91,10 +91,6 @@ Public Class ISLETMEKAYITNODUZENLEME
                 Islem.Commit()
                 Komut1.Dispose()
                 Reader1.Close()
-                Baglanti1.Close()
-                Baglanti1.Dispose()
-                Baglanti2.Close()
-                Baglanti2.Dispose()
             End Using
         End Using
         MsgBox("İşlem Tamamlanmıştır", MsgBoxStyle.Information)

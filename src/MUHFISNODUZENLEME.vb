@@ -124,10 +124,6 @@ Public Class MUHFISNODUZENLEME
                     Islem.Commit()
                     cmd.Dispose()
                     dataReader.Close()
-                    KONT.Close()
-                    KONT.Dispose()
-                    KONT2.Close()
-                    KONT2.Dispose()
                 End Using
             End Using
         End If
@@ -175,10 +171,6 @@ Public Class MUHFISNODUZENLEME
                     Islem.Commit()
                     cmd.Dispose()
                     dataReader.Close()
-                    KONT.Close()
-                    KONT.Dispose()
-                    KONT2.Close()
-                    KONT2.Dispose()
                 End Using
             End Using
         End If
